@@ -1,0 +1,7 @@
+''' <summary>
+''' Sales channel entry; CoCanalVenta matches CanalVentaXEstadoInversion's String key.
+''' </summary>
+Friend Class clsCanalVenta
+    Public CoCanalVenta As String
+    Public DeCanalVenta As String
+End Class

@@ -1,0 +1,588 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Xml
+Imports NORREVAN.Ingresadores.ValidacionesAC
+Imports System.Text
+Imports VB = Microsoft.VisualBasic
+
+Partial Class frmPrincipal
+    Inherits System.Windows.Forms.Form
+
+#Region "AUXILIAR CUSTODIA"
+
+
+    ''' <summary>
+    ''' Builds the custody ledger package from the tree, writes it to the destination folder, asks
+    ''' before overwriting, then logs and clears the package. Needs an existing destination folder
+    ''' and at least one included file.
+    ''' </summary>
+    Private Sub iProcesarArchivoAuxiliarCustodia()
+
+
+        Dim msg_error As String
+        Dim archivoeXML As String = String.Empty
+        Dim archivoAuxiliarCustodiaXML As XmlDocument = Nothing
+
+
+        Try
+            If DirDestinoTxt.Text = "" Then
+                MsgBox("Debe especificar un directorio destino.", MsgBoxStyle.Exclamation, "Atención")
+                Exit Sub
+            End If
+
+            If (System.IO.Directory.Exists(DirDestinoTxt.Text)) Then
+                ' A package root without files does nothing and shows no message. The dialog only
+                ' appears when the tree has no root at all.
+                If ArbolAuxiliarCustodia.Nodes.Count > 0 Then
+                    If ArbolAuxiliarCustodia.Nodes(0).Nodes.Count > 0 Then
+
+                        LoadingACFileShow()
+
+
+                        msg_error = ControlAuxiliarCustodia.ProcesarArbol(DirDestinoTxt.Text,
+                                                                   ArbolAuxiliarCustodia.Nodes,
+                                                                   archivoAuxiliarCustodiaXML,
+                                                                   ControlAuxiliarCustodia.CoPeriodicidadProyectoAuxiliarCustodia,
+                                                                   DTPFechaAuxiliarCustodia.Value,
+                                                                   archivoeXML, ProgressBarAC)
+                        LoadingACFileHide()
+
+                        ' A non-empty message leaves the destination untouched and only shows the
+                        ' log.
+                        If (msg_error = "") Then
+                            If File.Exists(archivoeXML) Then
+                                If MsgBox("El archivo destino ya existe, ¿desea sobreescribirlo?", MsgBoxStyle.YesNo, "Atención") = MsgBoxResult.Yes Then
+
+                                    Try
+
+                                        ' Truncate needs an existing file and empties it before
+                                        ' writing. Another process holding the file makes the open
+                                        ' throw, and that is caught just below.
+                                        Dim fileStream As FileStream = New FileStream(archivoeXML, FileMode.Truncate, FileAccess.Write, FileShare.Read)
+
+                                        Dim cadena As String = archivoAuxiliarCustodiaXML.InnerXml
+                                        ' Encoding.Default is the machine's ANSI code page, while
+                                        ' the investment package is written as UTF-8. The two
+                                        ' outputs can differ in bytes for the same text.
+                                        Dim writer As StreamWriter = New StreamWriter(fileStream, System.Text.Encoding.Default)
+                                        ' WriteLine adds a line break after the XML text.
+                                        writer.WriteLine(cadena)
+                                        writer.Close()
+                                        fileStream.Close()
+                                    Catch ex As Exception
+                                        System.Windows.Forms.MessageBox.Show("El archivo está siendo utilizando por otra aplicación",
+                                                                             "Error al salvar archivo",
+                                                                             MessageBoxButtons.OK,
+                                                                             MessageBoxIcon.Error)
+                                        LoadingACFileHide()
+                                    End Try
+
+                                    ' These steps run after the inner handler, so a failed
+                                    ' overwrite is only reported. The log is still written and the
+                                    ' package still cleared.
+                                    ControlBitacora.CrearBitacoraXMLAuxiliarCustodia("\ConvertidorXML.log",
+                                                                                      archivoeXML)
+                                    ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log",
+                                                                           ControlAuxiliarCustodia.GenerarReporteXMLAuxiliarCustodia(archivoAuxiliarCustodiaXML,
+                                                                                                                                     archivoeXML))
+                                    ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                                    iBorrarPaqueteAuxiliarCustodia()
+                                End If
+                            Else
+                                ' CreateNew throws if the file appears after the existence check.
+                                ' That case reaches only the outer handler's generic message.
+                                Dim fileStream As FileStream = New FileStream(archivoeXML, FileMode.CreateNew, FileAccess.Write, FileShare.Read)
+                                Dim cadena As String = archivoAuxiliarCustodiaXML.InnerXml
+                                Dim writer As StreamWriter = New StreamWriter(fileStream, System.Text.Encoding.Default)
+                                writer.WriteLine(cadena)
+                                writer.Close()
+                                fileStream.Close()
+
+                                ControlBitacora.CrearBitacoraXMLAuxiliarCustodia("\ConvertidorXML.log",
+                                                                                  archivoeXML)
+                                ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log",
+                                                                       ControlAuxiliarCustodia.GenerarReporteXMLAuxiliarCustodia(archivoAuxiliarCustodiaXML,
+                                                                                                                                 archivoeXML))
+                                ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                                iBorrarPaqueteAuxiliarCustodia()
+                            End If
+                        Else
+                            ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                        End If
+                    End If
+                Else
+                    MsgBox("No ha incluido ningún archivo de Auxiliar de Custodia al proyecto.", MsgBoxStyle.Exclamation, "Resultado")
+                End If
+            Else
+                MsgBox("El directorio destino no existe. Por favor, especifique un directorio válido.", MsgBoxStyle.Exclamation, "Atención")
+            End If
+
+        Catch
+            ' Every error reaches the user as the same message with no detail.
+            MsgBox("Hubo un error no determinado.", MsgBoxStyle.Exclamation, "Atención")
+        Finally
+            ' Finally also runs after the early Exit Sub, so the loading indicator and wait cursor
+            ' are always cleared.
+            LoadingACFileHide()
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' Selects the first regulated entity and package when nothing is selected, so later code does
+    ''' not start from an empty choice.
+    ''' </summary>
+    Private Sub _Tabs_TabPage4_Enter(sender As Object, e As EventArgs) Handles _Tabs_TabPage4.Enter
+        If Me.ReguladoAuxiliarCustodiaCmbo.SelectedIndex = -1 Then
+            If Me.ReguladoAuxiliarCustodiaCmbo.Items.Count > 0 Then
+                Me.ReguladoAuxiliarCustodiaCmbo.SelectedIndex = 0
+            End If
+        End If
+
+        If Me.PaqueteAuxiliarCustodiaCmbo.SelectedIndex = -1 Then
+            If Me.PaqueteAuxiliarCustodiaCmbo.Items.Count > 0 Then
+                Me.PaqueteAuxiliarCustodiaCmbo.SelectedIndex = 0
+            End If
+        End If
+    End Sub
+    Private Sub LoadingACFileHide()
+        GIFLoadingAC.Hide()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+    Private Sub LoadingACFileShow()
+        GIFLoadingAC.Show()
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+    End Sub
+
+#End Region
+
+    Private Sub PaqueteIMCmbo_SelectedValueChanged(sender As Object, e As EventArgs) Handles PaqueteIMCmbo.SelectedValueChanged
+
+        If PaqueteIMCmbo.Text <> "" Then
+            ' Takes the code before the first colon, so "12:Mensual" loads periods for package 12.
+            ' An empty text is skipped to avoid a failed conversion.
+            ControlAdminXML.LlenarPeriodosIM(PeriodoIMCmbo,
+                                             CType(Split(PaqueteIMCmbo.Text, ":")(0), Short)
+                                            )
+        End If
+
+    End Sub
+
+#Region "Inversiones de Empresas"
+
+    Private Sub TBInversiones_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _TBInversiones_Button1.Click, _TBInversiones_Button2.Click, _TBInversiones_Button3.Click, _TBInversiones_Button4.Click, _TBInversiones_Button5.Click, _TBInversiones_Button6.Click, _TBInversiones_Button7.Click
+        Dim Button As System.Windows.Forms.ToolStripItem = CType(eventSender, System.Windows.Forms.ToolStripItem)
+        ' The action is chosen by the button's position in its toolbar (first button is 1), not by
+        ' its name, so reordering or inserting toolbar buttons changes which action each click
+        ' runs.
+        Select Case Button.Owner.Items.IndexOf(Button) + 1
+            Case 1
+                crearPaqueteIE()
+
+            Case 2
+                borrarPaqueteIE()
+
+            Case 3
+                validarArchivoIE()
+
+            Case 4
+                incluirArchivoIE()
+
+            Case 5
+                excluirArchivoIE()
+
+            Case 6
+                incluirArchivoIEVacio()
+
+            Case 7
+                procesarArchivoIE()
+
+        End Select
+
+    End Sub
+    ''' <summary>
+    ''' Exit Function returns the default False, so this returns True only when package, period,
+    ''' year and product are all chosen.
+    ''' </summary>
+    Private Function ChequearPaqueteIE() As Boolean
+
+        If PaqueteIECombo.Text = "" Then
+            MsgBox("Debe escoger un paquete de Inversiones de Empresas.",
+                    MsgBoxStyle.Exclamation, "Advertencia")
+            Exit Function
+        End If
+
+        If PeriodoIECombo.Text = "" Then
+            MsgBox("Debe escoger un periodo de envío.", MsgBoxStyle.Exclamation, "Advertencia")
+            Exit Function
+        End If
+
+        If AnoIECombo.Text = "" Then
+            MsgBox("Debe escoger el año al que corresponde la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+            Exit Function
+        End If
+
+        If ProductosIECombo.Text = "" Then
+            MsgBox("Debe escoger el producto al que corresponde la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+            Exit Function
+        End If
+
+        Return True
+    End Function
+    ''' <summary>
+    ''' Confirmation is asked only when the document tree already holds nodes.
+    ''' </summary>
+    Private Sub paqueteIE()
+        If ChequearPaqueteDoc() Then
+            If Not ArbolDocs.Nodes.Count < 1 Then
+                If MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then
+                    CrearPaqueteDoc()
+                End If
+            Else
+                CrearPaqueteDoc()
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' Starts a new investment package with a single root node. It stores the periodicity, period
+    ''' number and year that processing reads later.
+    ''' </summary>
+    Private Sub crearPaqueteIE()
+        If Not ChequearPaqueteIE() Then
+            Exit Sub
+        End If
+
+        Dim codigoDePeriocidad As Short
+        If ArbolIE.Nodes.Count >= 0 Then
+            ArbolIE.Nodes.Clear()
+            ' Later inclusions find this root by the key "idPadre". The period text must contain a
+            ' colon, or Split(...)(1) throws.
+            ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, 5, 5)
+            ArbolIE.Nodes.Item("idPadre").Expand()
+            ArbolIE.SelectedNode = ArbolIE.Nodes.Item("idPadre")
+            numHijos = 1
+            ' Period and year stay locked while the package exists. Only borrarPaqueteIE unlocks
+            ' them.
+            PeriodoIECombo.Enabled = False
+            AnoIECombo.Enabled = False
+            ' Combo texts take the form "code:description". The numeric code before the colon is
+            ' converted to Short, and a non-numeric prefix throws.
+            codigoDePeriocidad = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
+            ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
+            ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
+        Else
+            TBPrincipal.Items.Item(2).Enabled = False
+            If MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then
+                ArbolIE.Nodes.Clear()
+                ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, 5, 5)
+                ArbolIE.Nodes.Item("idPadre").Expand()
+                ArbolIE.SelectedNode = ArbolIE.Nodes.Item("idPadre")
+                numHijos = 1
+                PeriodoIECombo.Enabled = False
+                AnoIECombo.Enabled = False
+
+                codigoDePeriocidad = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
+                ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
+                ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
+                TBPrincipal.Items.Item(2).Enabled = False
+            End If
+        End If
+
+        PaqueteIMCmbo.Enabled = False
+
+    End Sub
+    Private Sub borrarPaqueteIE()
+
+        If MsgBox("¿Desea borrar el paquete actual?", MsgBoxStyle.YesNo, "Eliminar Paquete") = MsgBoxResult.Yes Then
+            ArbolIE.Nodes.Clear()
+            TBPrincipal.Items.Item(2).Enabled = True
+            PeriodoIECombo.Enabled = True
+            AnoIECombo.Enabled = True
+        End If
+
+    End Sub
+    Private Sub validarArchivoIE()
+        If ArchOrigenTxt.Text = "" Then
+            MsgBox("Debe especificar un archivo de origen para validar.", MsgBoxStyle.Exclamation, "Atención")
+            Exit Sub
+        End If
+
+        If Dir(ArchOrigenTxt.Text) = "" Then
+            MsgBox("El archivo de origen no existe. Por favor especifique un archivo válido.", MsgBoxStyle.Exclamation, "Atención")
+            Exit Sub
+        End If
+
+        ' Tab index 6 is hard-coded. When the Excel option is on, the workbook is converted before
+        ' validation reads the path, so moving that tab changes whether conversion happens.
+        If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
+            ControlInversionesEmpresas.ProcesarArchivoExcel(ArchOrigenTxt.Text.Trim())
+        End If
+        ' A failed validation shows the TXT log, not the XML log used after processing.
+        If ControlInversionesEmpresas.validarArchivoIE(ArchOrigenTxt.Text.Trim(), ControlAdminXML.FechaDeInversion, Nothing, 0) Then
+            MsgBox("La validación del archivo de Inversiones ha sido exitosa.", MsgBoxStyle.Information, "Resultado")
+        Else
+            ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
+        End If
+
+    End Sub
+    ''' <summary>
+    ''' Validates the source file and adds it under the package root along with its path, line
+    ''' count, package and, for roles 4 and 5, the capital requirement.
+    ''' </summary>
+    Private Sub incluirArchivoIE()
+
+        Dim renVal As Boolean = True
+        Dim silaCed As Short
+        Dim msgCartRep As String
+        Dim rolReg As Short
+        Dim NumOperaciones As Short = 4
+        Dim RutaGuardar As String
+
+        Try
+            If ArchOrigenTxt.Text = "" Then
+                MsgBox("Debe especificar un archivo de origen a incluir.", MsgBoxStyle.Exclamation, "Atención")
+                Exit Sub
+            End If
+
+            ' The Excel conversion runs before any package or field check. It happens even when
+            ' the inclusion is later refused.
+            If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
+                ControlInversionesEmpresas.ProcesarArchivoExcel(ArchOrigenTxt.Text.Trim())
+            End If
+
+            If ArbolIE.Nodes.Count > 0 Then
+
+                If ArchOrigenTxt.Text <> "" Then
+                    If PaqueteIECombo.Text <> "" Then
+                        If ProductosIECombo.Text <> "" Then
+                            ' The regulated code is the text before the first colon, trimmed, so "
+                            ' 123 : Fondo" gives "123". Text without a colon makes InStr return 0,
+                            ' Mid gets a length of -1 and throws, and the outer handler reports
+                            ' it.
+                            msgCartRep = Trim(Mid(ProductosIECombo.Text, 1, InStr(ProductosIECombo.Text, ":") - 1))
+                            rolReg = ControlAdminXML.getRolRegulado(msgCartRep)
+
+                            ' Roles 4 and 5 need a capital requirement. Every other role passes
+                            ' this check whatever the text box holds.
+                            If Not ((rolReg <> 4 And rolReg <> 5) Or ((rolReg = 4 Or rolReg = 5) And Trim(txtReqCapital.Text) <> "")) Then
+                                MsgBox("Debe ingresar el Requerimiento de Capital de la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+                                Exit Sub
+                            End If
+
+                            silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                            Dim Periocidad As Short = ControlAdminXML.getPeriodicidadXPaqueteCartera(silaCed)
+                            ' A value of 0 means no project periodicity has been recorded yet.
+                            ' Otherwise the chosen package must have the same periodicity.
+                            If ControlCarterasFondos.CoPeriodicidadProyecto > 0 Then
+                                If ControlCarterasFondos.CoPeriodicidadProyecto <> Periocidad Then
+                                    MsgBox("El paquete que desea agregar posee " &
+                                           "periodicidad diferente a los paquetes incluidos en el proyecto." & vbCrLf &
+                                           "Por favor, seleccione otro paquete.")
+                                    renVal = False
+                                End If
+                            End If
+                            If renVal Then
+                                If ControlAdminXML.RolEntregaPaquete(rolReg, silaCed) Then
+                                    If ControlInversionesEmpresas.validarArchivoIE(ArchOrigenTxt.Text,
+                                                                                   ControlAdminXML.FechaDeInversion,
+                                                                                   Nothing, 0) Then
+
+                                        ' agrega el elemento inversion proyecto al arbol.
+                                        Dim idNodoInv As String = "idPaquete_" & CStr(silaCed) & "_" & msgCartRep
+                                        ' The key joins the package code and the regulated code,
+                                        ' so package 12 for regulated "123" gives
+                                        ' "idPaquete_12_123". Each pair may appear only once in
+                                        ' the tree.
+                                        If ArbolIE.Nodes.Find(idNodoInv, True).Length > 0 Then
+                                            MsgBox("Ya existe un nodo para el regulado seleccionado.", MsgBoxStyle.Exclamation, "Atención")
+                                            Exit Sub
+                                        End If
+
+                                        If ArbolIE.Nodes.Count = 1 Then ' si es la primera inversión agregada al proyecto solamente
+                                            silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                                            ControlCarterasFondos.CoPeriodicidadProyecto = ControlAdminXML.getPeriodicidadXPaqueteCartera(silaCed)
+                                        End If
+
+                                        ' Every line of the source file is counted, blank ones
+                                        ' included. A file with more than 32767 lines cannot fit
+                                        ' in a Short, so the conversion throws and the outer
+                                        ' handler reports it.
+                                        NumOperaciones = CType(System.IO.File.ReadLines(ArchOrigenTxt.Text).Count, Short)
+                                        ' Images 1 and 2 are the normal and selected icons of an
+                                        ' included file. Its detail nodes use 4 and 3.
+                                        ArbolIE.Nodes.Find("idPadre", True).Item(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2)
+
+                                        ' numHijos keeps the detail-node keys of different files
+                                        ' apart. The first file gets "idInfo1Path", the second
+                                        ' "idInfo2Path", and so on.
+                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Path",
+                                                                                       "Ubicación: " & ArchOrigenTxt.Text,
+                                                                                       4, 3)
+
+                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Lineas",
+                                                                                       "Cantidad de Operaciones presentes en el archivo: " & CStr(NumOperaciones),
+                                                                                       4, 3)
+                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Paq",
+                                                                                       "Paquete de información código " &
+                                                                                       PaqueteIECombo.Text,
+                                                                                        4, 3)
+                                        If rolReg = 4 Or rolReg = 5 Then   'Fondo
+                                            ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "ReqCap",
+                                                                                           "Requerimiento de Capital: " & txtReqCapital.Text,
+                                                                                           4, 3)
+                                        End If
+
+                                        numHijos = numHijos + 1
+
+                                        ' Clearing these fields means the next regulated file
+                                        ' needs its capital requirement entered again.
+                                        txtValorRiesgo.Text = ""
+                                        txtReqCapital.Text = ""
+
+                                        ArbolIE.ExpandAll()
+                                    Else
+                                        ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
+                                    End If
+                                Else
+                                    MsgBox("El regulado seleccionado (" & Trim(msgCartRep) & ") " &
+                                           "no está destinado a entregar el paquete seleccionado (" & silaCed & ").",
+                                           MsgBoxStyle.Exclamation, "Advertencia")
+                                End If
+                            End If
+
+                        Else
+                            MsgBox("Debe escoger un Responsable para la inversión.",
+                                   MsgBoxStyle.Exclamation, "Advertencia")
+
+                        End If
+                    Else
+                        MsgBox("Debe escoger un paquete de inversión.",
+                               MsgBoxStyle.Exclamation, "Advertencia")
+
+                    End If
+                Else
+                    MsgBox("Debe seleccionar un archivo de inversión.",
+                           MsgBoxStyle.Exclamation,
+                           "Advertencia")
+
+                End If
+            Else
+                MsgBox("Debe crear un paquete antes de incluir archivos de inversiones.",
+                       MsgBoxStyle.Exclamation, "Advertencia")
+            End If
+
+            If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
+            End If
+
+        Catch ex As Exception
+            MsgBox("Ha ocurrido el error: " & ex.Message,
+                   MsgBoxStyle.Critical,
+                   "Advertencia")
+        End Try
+
+    End Sub
+    Private Sub excluirArchivoIE()
+
+        If ArchOrigenTxt.Text = "" Then
+            MsgBox("Debe especificar un archivo de origen a excluir.", MsgBoxStyle.Exclamation, "Atención")
+            Exit Sub
+        End If
+
+        If ArbolIE.Nodes.Count > 0 Then
+            ' InStr returns a position, and any non-zero position counts as True. Only nodes whose
+            ' key contains "idPaquete" can be removed, so the root and its detail lines stay.
+            If InStr(ArbolIE.SelectedNode.Name, "idPaquete") Then
+                If MsgBox("¿Desea excluir la inversión seleccionada del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
+                    ArbolIE.Nodes.Remove(ArbolIE.SelectedNode)
+                End If
+            End If
+
+        End If
+
+    End Sub
+    ''' <summary>
+    ''' Builds the investment package from the tree and writes it as UTF-8, asking before
+    ''' overwriting an existing file.
+    ''' </summary>
+    Private Sub procesarArchivoIE()
+        Dim msg_error As String
+
+        Dim archivoeXML As String = String.Empty
+        Dim archivoInversionesXML As XmlDocument = Nothing
+        Try
+            ' The month and day come from the selected period and the year from the year combo.
+            ' This runs before the folder check, so a missing selection, or a day that the chosen
+            ' year lacks, fails here with the generic error message.
+            Dim varFecha As Date = PeriodoIECombo.SelectedItem.Value
+            Dim varAno As Integer = AnoIECombo.SelectedItem
+            ControlAdminXML.FechaDeInversion = New Date(varAno, varFecha.Month, varFecha.Day)
+
+            If DirDestinoTxt.Text = "" Then
+                MsgBox("Debe especificar un directorio destino.", MsgBoxStyle.Exclamation, "Atención")
+                Exit Sub
+            End If
+
+            Dim idPeriodicidad As String = ControlInversionesEmpresas.CoPeriodicidadIE
+            Dim numeroPeriodo As String = ControlInversionesEmpresas.NuPeriodoIE
+            Dim ano As String = ControlInversionesEmpresas.NuAnoIE
+
+            If (System.IO.Directory.Exists(DirDestinoTxt.Text)) Then
+                ArbolIE.ExpandAll()
+                If ArbolIE.Nodes.Count > 0 Then
+                    If ArbolIE.Nodes(0).Nodes.Count > 0 Then
+
+                        msg_error = ControlInversionesEmpresas.ProcesarArbol(Trim(DirDestinoTxt.Text),
+                                                                             ArbolIE.Nodes,
+                                                                             ControlAdminXML.FechaDeInversion,
+                                                                             archivoInversionesXML, archivoeXML)
+                        If (msg_error = "") Then
+                            If File.Exists(archivoeXML) Then
+
+                                If MsgBox("El archivo destino ya existe, ¿desea sobreescribirlo?", MsgBoxStyle.YesNo, "Atención") = MsgBoxResult.Yes Then
+                                    ' Passing False overwrites any existing file. Encoding.UTF8
+                                    ' makes the writer emit a byte-order mark, and Write adds no
+                                    ' trailing line break.
+                                    Dim writer As StreamWriter = New StreamWriter(archivoeXML, False, System.Text.Encoding.UTF8)
+                                    writer.Write(archivoInversionesXML.OuterXml)
+                                    writer.Close()
+                                    ControlBitacora.CrearBitacoraXMLInversiones("\ConvertidorXML.log",
+                                                                                archivoeXML)
+                                    ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log",
+                                                                      ControlInversionesEmpresas.GenerarReporteXMLInversiones(archivoInversionesXML, archivoeXML))
+                                    ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                                    ' borrarPaqueteIE asks for confirmation again. If the user
+                                    ' declines, the written file stays but the tree is kept.
+                                    borrarPaqueteIE()
+
+                                End If
+                            Else
+                                Dim writer As StreamWriter = New StreamWriter(archivoeXML, False, System.Text.Encoding.UTF8)
+                                writer.Write(archivoInversionesXML.OuterXml)
+                                writer.Close()
+                                ControlBitacora.CrearBitacoraXMLInversiones("\ConvertidorXML.log",
+                                                                                archivoeXML)
+                                ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log",
+                                                                   ControlInversionesEmpresas.GenerarReporteXMLInversiones(archivoInversionesXML, archivoeXML))
+                                ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                                borrarPaqueteIE()
+
+                            End If
+                        Else
+                            ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
+                        End If
+                    End If
+                Else
+                    MsgBox("No ha incluido ninguna inversión al proyecto.", MsgBoxStyle.Exclamation, "Resultado")
+                End If
+            Else
+                MsgBox("El directorio destino no existe. Por favor, especifique un directorio válido.", MsgBoxStyle.Exclamation, "Atención")
+            End If
+
+        Catch ex As Exception
+            MsgBox("Ha ocurrido el error: " & ex.Message, MsgBoxStyle.Critical, "Advertencia")
+        End Try
+    End Sub
+#End Region
+
+End Class
