@@ -38,7 +38,7 @@ Module ControlCarterasInmobiliarias
         ' line, which is not the third physical line when blank lines come before it.
         numLinea = 0
         'Modificado para agregar la Bitácora
-        ControlBitacora.CrearBitacoraInmobiliariaTXT("\ConvertidorTXT.log", ruta)
+        ControlBitacora.CrearBitacoraInmobiliariaTXT("\ConvertidorTXT.log", ruta, False)
 
         If File.Exists(ruta) Then
             If UCase(Path.GetExtension(ruta)) = ".TXT" Then

@@ -365,6 +365,11 @@ Partial Friend Class frmPrincipal
         End If
     End Sub
 
+    Private Sub VerificarROII_TAB()
+        Tabs.TabPages.Item(5).Enabled = numerodePaquetesOI > 0
+        Tabs.SelectedIndex = 0
+    End Sub
+
     ''' <summary>
     ''' Each check ends by selecting tab 0, so after this runs the first tab is always selected,
     ''' whatever was open before.

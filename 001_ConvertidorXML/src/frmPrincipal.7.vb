@@ -201,6 +201,20 @@ Partial Class frmPrincipal
 
     End Sub
 
+    ''' <summary>
+    ''' The controller holds the included file, so it is replaced by a new one.
+    ''' </summary>
+    Private Sub iBorrarArbolEInicializarSeccionROII()
+
+        ArbolROII.Nodes.Clear() 'Borra el arbol de procesamiento
+
+        ROII_dtpicker.Enabled = True
+        ROII_paqueteCmbo.Enabled = True
+        ROII_rolIntermediarioCmbo.Enabled = True
+        cntrlOperInter = New NORREVAN.ROII.CntrlOperacionesInternacionales.CntrlOperacionesInternacionales
+
+    End Sub
+
     Private Sub frmPrincipal_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' An exception from saving the last paths is not handled here.
@@ -453,7 +467,7 @@ InsertaNodo:
 
                     ' An empty string means success, and the XML to write is in xmlDoc. Any other
                     ' value is treated as an error, nothing is saved, and only the log is shown.
-                    MsgErr = ProcesarArbol(DirDestinoTxt.Text, ArbolDocs.Nodes, xmlDoc, CoPeriodicidadProyectoDoc, NuPeriodoProyectoDoc, NuAnoProyectoDoc, excelPkgFilename)
+                    MsgErr = ControlInfoDocumental.ProcesarArbol(DirDestinoTxt.Text, ArbolDocs.Nodes, xmlDoc, CoPeriodicidadProyectoDoc, NuPeriodoProyectoDoc, NuAnoProyectoDoc, excelPkgFilename)
 
                     ' Si no hubo error
                     If MsgErr = "" Then

@@ -411,24 +411,24 @@ Partial Class frmPrincipal
                                         NumOperaciones = CType(System.IO.File.ReadLines(ArchOrigenTxt.Text).Count, Short)
                                         ' Images 1 and 2 are the normal and selected icons of an
                                         ' included file. Its detail nodes use 4 and 3.
-                                        ArbolIE.Nodes.Find("idPadre", True).Item(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2)
+                                        ArbolIE.Nodes.Find("idPadre", True)(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2)
 
                                         ' numHijos keeps the detail-node keys of different files
                                         ' apart. The first file gets "idInfo1Path", the second
                                         ' "idInfo2Path", and so on.
-                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Path",
+                                        ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Path",
                                                                                        "Ubicación: " & ArchOrigenTxt.Text,
                                                                                        4, 3)
 
-                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Lineas",
+                                        ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Lineas",
                                                                                        "Cantidad de Operaciones presentes en el archivo: " & CStr(NumOperaciones),
                                                                                        4, 3)
-                                        ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "Paq",
+                                        ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Paq",
                                                                                        "Paquete de información código " &
                                                                                        PaqueteIECombo.Text,
                                                                                         4, 3)
                                         If rolReg = 4 Or rolReg = 5 Then   'Fondo
-                                            ArbolIE.Nodes.Find(idNodoInv, True).Item(0).Nodes.Add("idInfo" & CStr(numHijos) & "ReqCap",
+                                            ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "ReqCap",
                                                                                            "Requerimiento de Capital: " & txtReqCapital.Text,
                                                                                            4, 3)
                                         End If
@@ -500,6 +500,42 @@ Partial Class frmPrincipal
 
         End If
 
+    End Sub
+    ''' <summary>
+    ''' Declares that the selected company holds no investments, with the checks of
+    ''' incluirArchivoIE but no file. The line count of 0 makes ProcesarArbolInversiones write an
+    ''' empty package without reading the empty path.
+    ''' </summary>
+    Private Sub incluirArchivoIEVacio()
+        If ArbolIE.Nodes.Count = 0 Then
+            MsgBox("Debe crear un paquete antes de incluir archivos de inversiones.", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf PaqueteIECombo.Text = "" Then
+            MsgBox("Debe escoger un paquete de inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf ProductosIECombo.Text = "" Then
+            MsgBox("Debe escoger un Responsable para la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+        Else
+            Dim coRegulado As String = Trim(Mid(ProductosIECombo.Text, 1, InStr(ProductosIECombo.Text, ":") - 1))
+            Dim rolReg As Short = ControlAdminXML.getRolRegulado(coRegulado)
+            Dim coPaquete As Short = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+            Dim idNodoInv As String = "idPaquete_" & CStr(coPaquete) & "_" & coRegulado
+            If (rolReg = 4 Or rolReg = 5) And Trim(txtReqCapital.Text) = "" Then
+                MsgBox("Debe ingresar el Requerimiento de Capital de la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
+            ElseIf Not ControlAdminXML.RolEntregaPaquete(rolReg, coPaquete) Then
+                MsgBox("El regulado seleccionado (" & coRegulado & ") no está destinado a entregar el paquete seleccionado (" & coPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+            ElseIf ArbolIE.Nodes.Find(idNodoInv, True).Length > 0 Then
+                MsgBox("Ya existe un nodo para el regulado seleccionado.", MsgBoxStyle.Exclamation, "Atención")
+            Else
+                With ArbolIE.Nodes(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2).Nodes
+                    .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA, 4, 3)
+                    .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: 0", 4, 3)
+                    .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & PaqueteIECombo.Text, 4, 3)
+                    If rolReg = 4 Or rolReg = 5 Then .Add("idInfo" & CStr(numHijos) & "ReqCap", DescNODO_REQCAPITAL & txtReqCapital.Text, 4, 3)
+                End With
+                numHijos = numHijos + 1
+                txtReqCapital.Text = ""
+                ArbolIE.ExpandAll()
+            End If
+        End If
     End Sub
     ''' <summary>
     ''' Builds the investment package from the tree and writes it as UTF-8, asking before

@@ -1,0 +1,61 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the main form as the program creates it, with the stand-in configuration
+''' installed through ActualizarConfiguracion, and small files written for each test.
+''' </summary>
+Friend Module Entorno
+
+    Private _ventana As frmPrincipal
+
+    Public ReadOnly Property Carpeta As String
+        Get
+            Return My.Application.Info.DirectoryPath
+        End Get
+    End Property
+
+    Public ReadOnly Property Ventana As frmPrincipal
+        Get
+            If _ventana Is Nothing Then
+                _ventana = New frmPrincipal
+                ' The roles that frmPrincipal_Load allows before it reads the configuration.
+                Llamar("CargarListaRolesParticipantesPermitidos")
+                Dim desc As String = ""
+                Assert.True(Instalar(Path.Combine(Carpeta, "Datos", "Regulados.config"), desc), desc)
+            End If
+            Return _ventana
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs one of the form's own routines, as its toolbar handler does.
+    ''' </summary>
+    Public Function Llamar(ByVal rutina As String, ByVal ParamArray argumentos() As Object) As Object
+        Return GetType(frmPrincipal).GetMethod(rutina, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(_ventana, argumentos)
+    End Function
+
+    ''' <summary>
+    ''' Installs a configuration file as the toolbar's "Actualizar archivo de configuración" does.
+    ''' </summary>
+    Public Function Instalar(ByVal archivo As String, ByRef desc As String) As Boolean
+        Dim v As frmPrincipal = If(_ventana, Ventana)
+        Return ControlAdminXML.ActualizarConfiguracion(archivo, desc, v.ReguladoCmbo, v.ReguladoDocCmbo, v.PaqueteCmbo, v.PaqueteDocCmbo, v.PeriodoDocCmbo,
+                                                       v.FondosInmobiliariosCmbo, v.PaqueteIMCmbo, v.PeriodoIMCmbo, v.ReguladoPACmbo, v.PaquetePACmbo,
+                                                       v.ReguladoAuxiliarCustodiaCmbo, v.PaqueteAuxiliarCustodiaCmbo, v.PaqueteIECombo, v.PeriodoIECombo,
+                                                       v.AnoIECombo, v.ProductosIECombo, v)
+    End Function
+
+    Public Function Archivo(ByVal extension As String, ByVal ParamArray lineas() As String) As String
+        Dim ruta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & extension)
+        File.WriteAllLines(ruta, lineas)
+        Return ruta
+    End Function
+
+    ''' <summary>
+    ''' Text of a log that ControlBitacora wrote in the Temp folder.
+    ''' </summary>
+    Public Function Bitacora(ByVal nombre As String) As String
+        Return File.ReadAllText(Environment.GetEnvironmentVariable("Temp") & nombre)
+    End Function
+
+End Module
