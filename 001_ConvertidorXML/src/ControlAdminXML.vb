@@ -508,8 +508,11 @@ Module ControlAdminXML
                     ' Conf\Regulados.config. The copy must come before LeerParamsPersonalizados,
                     ' because every get function reads the installed path and not the file the
                     ' user picked.
+                    ' The installed file is kept so that a rejected one can be taken back out.
+                    Dim instalado As String = My.Application.Info.DirectoryPath + "\Conf\Regulados.config"
+                    Dim anterior As Byte() = If(File.Exists(instalado), File.ReadAllBytes(instalado), Nothing)
                     System.IO.File.Copy(archivo, My.Application.Info.DirectoryPath + "\Conf\Regulados.config", True)
-                    ' If this returns False, the copied file stays installed. Only tablaRegulados
+                    ' If this returns False, the previous file is put back. Only tablaRegulados
                     ' is given back its previous value in memory.
                     Dim r As Boolean = LeerParamsPersonalizados(ReguladoCmbo, ReguladoDocCmbo, PaqueteCmbo, PaquetesDocCmbo, _
                                                PeriodoDocCmbo, FondosInmobiliariosCmbo, PaqueteIMCmbo, PeriodoIMCmbo, ReguladoPACmbo, _
@@ -519,6 +522,7 @@ Module ControlAdminXML
                         Desc = "El archivo de configuración ha sido actualizado."
                         Return True
                     Else
+                        If anterior Is Nothing Then File.Delete(instalado) Else File.WriteAllBytes(instalado, anterior)
                         Desc = "El archivo de configuración no pudo ser actualizado."
                         Return False
                     End If

@@ -19,7 +19,7 @@ Partial Class frmPrincipal
 
         On Error GoTo 0
         'Obteniendo la última ruta raíz de la que se haya importado el archivo incluido
-        setUltimaRutaOrigen(System.IO.Path.GetDirectoryName(AbrirCartDlgOpen.FileName))
+        If AbrirCartDlgOpen.FileName <> "" Then setUltimaRutaOrigen(System.IO.Path.GetDirectoryName(AbrirCartDlgOpen.FileName))
         'estableciendo la última ruta de destino
         setUltimaRutaDestino(DirDestinoTxt.Text)
 
@@ -51,8 +51,9 @@ Partial Class frmPrincipal
 
     End Function
     Private Sub iAyuda()
+        ' The parameters go as "" rather than Nothing, which Mono cannot marshal back.
         ShellExecute(Handle.ToInt32, "Open", getRutaManual(), _
-      Nothing, ".", 1)
+      "", ".", 1)
     End Sub
 
     Private Sub iBorrarPaquete()

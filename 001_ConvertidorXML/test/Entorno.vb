@@ -45,6 +45,31 @@ Friend Module Entorno
                                                        v.AnoIECombo, v.ProductosIECombo, v)
     End Function
 
+    ''' <summary>
+    ''' Runs accion and answers every message box or dialog that it opens with respuesta, as the
+    ''' user would; returns the texts of the message boxes, in order.
+    ''' </summary>
+    Public Function Responder(ByVal respuesta As DialogResult, ByVal accion As Action) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim reloj As New Timer With {.Interval = 50}
+        AddHandler reloj.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.Modal Then
+                                           Dim texto = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                           textos.Add(If(texto Is Nothing, f.Text, texto.GetValue(f)))
+                                           f.DialogResult = respuesta
+                                       End If
+                                   Next
+                               End Sub
+        reloj.Start()
+        Try
+            accion()
+        Finally
+            reloj.Dispose()
+        End Try
+        Return textos
+    End Function
+
     Public Function Archivo(ByVal extension As String, ByVal ParamArray lineas() As String) As String
         Dim ruta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & extension)
         File.WriteAllLines(ruta, lineas)
