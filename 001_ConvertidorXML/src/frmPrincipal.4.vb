@@ -290,6 +290,17 @@ Partial Friend Class frmPrincipal
 Err_iIncluirArchivo:
     End Sub
 
+    ''' <summary>
+    ''' Only a Puesto or a SAFI reports a capital requirement with its portfolio, so the field is
+    ''' open for them alone.
+    ''' </summary>
+    Private Sub ReguladoCmbo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ReguladoCmbo.SelectedIndexChanged
+        If ReguladoCmbo.SelectedIndex < 0 Then Exit Sub
+        Dim rolDelRegulado As Int16 = ControlAdminXML.getRolRegulado(Trim(Mid(ReguladoCmbo.Text, 1, InStr(ReguladoCmbo.Text, ":") - 1)))
+        txtReqCapital.Enabled = (rolDelRegulado = RolRegulado.Puesto Or rolDelRegulado = RolRegulado.SAFI)
+        If Not txtReqCapital.Enabled Then txtReqCapital.Text = ""
+    End Sub
+
     Private Sub iIncluirArchivoAuxiliarCustodia()
         Dim numLineas As Long
         Dim periodicidad As Int16

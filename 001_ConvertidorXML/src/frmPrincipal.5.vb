@@ -591,7 +591,7 @@ exceptionArchivoConExistente:
             If InStr(ArbolXML.SelectedNode.Name, "idPaquete", CompareMethod.Binary) <> 0 Then
                 ' Nothing is removed unless the user confirms.
                 If MsgBox("¿Desea excluir la cartera seleccionada del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                    Me.ArbolXML.Nodes.Remove(ArbolXML.SelectedNode)
+                    ArbolXML.SelectedNode.Remove()
                 End If
             End If
         End If
@@ -615,29 +615,29 @@ exceptionArchivoConExistente:
                         ' Two children means the Paq node plus this file, so removing the package
                         ' removes both. Example: Paq plus Inmuebles leaves nothing worth keeping.
                         If (ArbolIM.SelectedNode.Parent.GetNodeCount(False) = 2) Then
-                            ArbolIM.Nodes.Remove(nodoPadre)
+                            nodoPadre.Remove()
                         Else
                             ' With three or more children, only the file goes. The package is then
                             ' kept while any file remains.
                             If (InStr(nodoSeleccionado.Name, "Inmuebles", CompareMethod.Binary) > 0) Then 'es un archivo de IM y debe eliminarse correctamente
-                                ArbolIM.Nodes.Remove(ArbolIM.SelectedNode)
+                                ArbolIM.SelectedNode.Remove()
                                 ' Only the Paq node remains, so the package goes too.
                                 If (nodoPadre.GetNodeCount(False) = 1) Then
-                                    ArbolIM.Nodes.Remove(nodoPadre)
+                                    nodoPadre.Remove()
                                 End If
                             ElseIf (InStr(nodoSeleccionado.Name, "Inquilinos", CompareMethod.Binary) > 0) Then 'es un archivo de IQ y debe eliminarse correctamente
                                 ' Same rule as the property branch: drop the package if only its
                                 ' Paq node is left.
-                                ArbolIM.Nodes.Remove(ArbolIM.SelectedNode)
+                                ArbolIM.SelectedNode.Remove()
                                 If (nodoPadre.GetNodeCount(False) = 1) Then
-                                    ArbolIM.Nodes.Remove(nodoPadre)
+                                    nodoPadre.Remove()
                                 End If
                             Else 'es un archivo de morosidad y debe eliminarse correctamente, con una segunda validación adicional
                                 ' Any other non-Paq node is treated as the delinquency entry,
                                 ' whether a file or the declaration.
-                                ArbolIM.Nodes.Remove(ArbolIM.SelectedNode)
+                                ArbolIM.SelectedNode.Remove()
                                 If (nodoPadre.GetNodeCount(False) = 1) Then 'NO DEBE SUCEDER
-                                    ArbolIM.Nodes.Remove(nodoPadre)
+                                    nodoPadre.Remove()
                                 End If
                             End If
                         End If

@@ -429,7 +429,7 @@ InsertaNodo:
 
                     If MsgBox("¿Desea excluir el documento seleccionado del proyecto?", _
                     MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                        ArbolDocs.Nodes.Remove(ArbolDocs.SelectedNode)
+                        ArbolDocs.SelectedNode.Remove()
                     End If
                 End If
             End If

@@ -300,7 +300,7 @@ errConstruirSintaxisQuery:
             ' InStr returns the match position, so any nonzero value counts as True.
             If InStr(ArbolPA.SelectedNode.Name, "idPaquete") Then
                 If MsgBox("¿Desea excluir el archivo seleccionado del proyecto?", MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton1, "Confirmación") = MsgBoxResult.Yes Then
-                    ArbolPA.Nodes.Remove(ArbolPA.SelectedNode)
+                    ArbolPA.SelectedNode.Remove()
                 End If
             End If
         End If
@@ -318,7 +318,7 @@ errConstruirSintaxisQuery:
 
                     Try
                         ' Errors during removal are caught and not reported.
-                        ArbolAuxiliarCustodia.Nodes.Remove(ArbolAuxiliarCustodia.SelectedNode)
+                        ArbolAuxiliarCustodia.SelectedNode.Remove()
                     Catch ex As Exception
 
                     End Try

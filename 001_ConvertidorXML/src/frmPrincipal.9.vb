@@ -494,7 +494,7 @@ Partial Class frmPrincipal
             ' key contains "idPaquete" can be removed, so the root and its detail lines stay.
             If InStr(ArbolIE.SelectedNode.Name, "idPaquete") Then
                 If MsgBox("¿Desea excluir la inversión seleccionada del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                    ArbolIE.Nodes.Remove(ArbolIE.SelectedNode)
+                    ArbolIE.SelectedNode.Remove()
                 End If
             End If
 
