@@ -40,11 +40,15 @@ Module ControlCarterasFondos
     End Function
 
     ''' <summary>
-    ''' "" when valor converts to Decimal in the current culture, otherwise the log line for it.
+    ''' "" when CDec converts valor in the current culture, otherwise the log line for it. CDec
+    ''' also reads exponents, which the callers report on their own.
     ''' </summary>
     Public Function ValidarCurrency(ByVal valor As String, ByVal numLinea As Long, ByRef Desc As String) As String
-        Dim numero As Decimal
-        If Decimal.TryParse(valor, numero) Then Return ""
+        Try
+            Dim numero As Decimal = CDec(valor)
+            Return ""
+        Catch
+        End Try
         Return ENC_LINEA & numLinea & ": El valor (" & valor & ") identificado como " & Desc & " no corresponde a un formato numérico válido." & CultureInfo.ObtenerDiagnosticoRegionalDecimal(valor) & FIN_LINEA
     End Function
 
