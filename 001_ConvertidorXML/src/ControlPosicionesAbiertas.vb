@@ -193,20 +193,21 @@ Module ControlPosicionesAbiertas
                 If InStr(nodos(i).Nodes(j).Name, "idPaquete") > 0 Then
 
                     ' On this branch no text file is read; the package is built from a freshly
-                    ' created EntidadPaqPosAbierta.
-                    If InStr(nodos(i).Nodes(j).Nodes(0).Name, "LineasX") > 0 Then
+                    ' created EntidadPaqPosAbierta. iIndicarCeroOperaciones puts the LineasX node
+                    ' after the Paq node.
+                    If InStr(nodos(i).Nodes(j).Nodes(1).Name, "LineasX") > 0 Then
 
-                        ' Drops the first Len("idPaquete") = 9 characters and takes the third "_"
-                        ' token. For a text such as "idPaquete_12_ABC" the rest is "_12_ABC",
+                        ' Drops the first Len("idPaquete") = 9 characters of the package node's
+                        ' Name and takes the third "_" token. For "idPaquete_12_ABC" the rest is "_12_ABC",
                         ' which splits into "", "12", "ABC" and gives "ABC". Fewer than three
                         ' tokens raise an IndexOutOfRangeException.
-                        varParticipanteProcesado = Split(Mid(nodos(i).Nodes(j).Nodes(0).Text, Len("idPaquete") + 1), "_")(2)
+                        varParticipanteProcesado = Split(Mid(nodos(i).Nodes(j).Name, Len("idPaquete") + 1), "_")(2)
 
 
-                        ' The same text split whole gives "idPaquete", "12", "ABC", so idLote is
+                        ' The same Name split whole gives "idPaquete", "12", "ABC", so idLote is
                         ' 12. CShort raises an exception for a non-numeric token or one outside
                         ' -32768..32767.
-                        idLote = CShort(Split(nodos(i).Nodes(j).Nodes(0).Text, "_")(1))
+                        idLote = CShort(Split(nodos(i).Nodes(j).Name, "_")(1))
 
                         PaquetePA = New EntidadPaqPosAbierta
 
