@@ -167,6 +167,169 @@ Partial Class frmPrincipal
 
     End Sub
 
+#Region "Operaciones Internacionales"
+
+    ''' <summary>
+    ''' Selects the first participant, package and role when none is chosen, as the Auxiliar de
+    ''' Custodia tab does.
+    ''' </summary>
+    Private Sub _Tabs_TabPage5_Enter(sender As Object, e As EventArgs) Handles _Tabs_TabPage5.Enter
+        For Each combo As ComboBox In {ROII_reguladoCmbo, ROII_paqueteCmbo, ROII_rolIntermediarioCmbo}
+            If combo.SelectedIndex = -1 AndAlso combo.Items.Count > 0 Then combo.SelectedIndex = 0
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Starts a package for the cut-off date and gives the controller what its checks and XML
+    ''' header read. A date that is not one of the packages' cut-offs is accepted only if the user
+    ''' confirms it, and belongs to the period of the next cut-off.
+    ''' </summary>
+    Private Sub ROII_crearPaquete_Click(sender As Object, e As EventArgs) Handles ROII_crearPaquete.Click
+        If ROII_paqueteCmbo.SelectedItem Is Nothing OrElse ROII_reguladoCmbo.Text = "" OrElse ROII_rolIntermediarioCmbo.SelectedItem Is Nothing Then
+            MsgBox("Debe escoger el participante, el paquete y el rol de Operaciones Internacionales.", MsgBoxStyle.Exclamation, "Advertencia")
+            Exit Sub
+        End If
+
+        Dim fechaCorte As Date = ROII_dtpicker.Value.Date
+        Dim periodo As Short = 0
+        For Each corte As KeyValuePair(Of Date, Short) In tablaPeriodosROII
+            If corte.Key >= fechaCorte Then
+                periodo = corte.Value
+                Exit For
+            End If
+        Next
+        If Not tablaPeriodosROII.ContainsKey(fechaCorte) AndAlso MsgBox("La fecha que ha especificado no es una fecha de corte regular. ¿Desea continuar?", MsgBoxStyle.YesNo, "Atención") <> MsgBoxResult.Yes Then Exit Sub
+        If ArbolROII.Nodes.Count >= 1 AndAlso MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") <> MsgBoxResult.Ok Then Exit Sub
+
+        ArbolROII.Nodes.Clear()
+        ArbolROII.Nodes.Add("idPadre", "Paquete de Operaciones Internacionales de " & CoParticipante & " para el periodo con corte " & fechaCorte.ToString("dd/MM/yyyy"), 5, 5)
+        ArbolROII.Nodes("idPadre").Expand()
+        ArbolROII.SelectedNode = ArbolROII.Nodes("idPadre")
+        numHijos = 1
+        ROII_dtpicker.Enabled = False
+        ROII_paqueteCmbo.Enabled = False
+        ROII_rolIntermediarioCmbo.Enabled = False
+
+        Dim paquete As clsPaquete = ROII_paqueteCmbo.SelectedItem
+        Dim rol As clsROII_RolIntermediario = ROII_rolIntermediarioCmbo.SelectedItem
+        With cntrlOperInter
+            .archivo = Nothing
+            .fechaCorte = fechaCorte
+            .periodicidad = getPeriodicidadXPaqueteOperIner(paquete.CoPaquete)
+            .periodo = periodo
+            .coPaquete = paquete.CoPaquete
+            .coRegulado = CoParticipante
+            .coRol = rol.CoRol
+            .deRol = rol.DeRol
+            .coEntidad = rol.CoEntidad
+            .MonedasISO = tablaMonedasROII
+        End With
+    End Sub
+
+    Private Sub ROII_borrarPaquete_Click(sender As Object, e As EventArgs) Handles ROII_borrarPaquete.Click
+        If MsgBox("¿Desea borrar el proyecto actual?", MsgBoxStyle.YesNo, "Eliminar Proyecto") = MsgBoxResult.Yes Then
+            iBorrarArbolEInicializarSeccionROII()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Checks the chosen file on a controller of its own, so the included file stays as it is.
+    ''' </summary>
+    Private Sub ROII_validarPaquete_Click(sender As Object, e As EventArgs) Handles ROII_validarPaquete.Click
+        If ArchOrigenTxt.Text = "" Then
+            MsgBox("Debe especificar un archivo de origen para validar.", MsgBoxStyle.Exclamation, "Atención")
+        ElseIf Dir(ArchOrigenTxt.Text) = "" Then
+            MsgBox("El archivo de origen no existe. Por favor especifique un archivo válido.", MsgBoxStyle.Exclamation, "Atención")
+        Else
+            Dim validador As New NORREVAN.ROII.CntrlOperacionesInternacionales.CntrlOperacionesInternacionales With {.fechaCorte = ROII_dtpicker.Value, .MonedasISO = tablaMonedasROII}
+            If ValidarArchivoROII(validador, ArchOrigenTxt.Text, ROII_chk_usar_excel.Checked) Then
+                MsgBox("La validación del archivo de Operaciones Internacionales ha sido exitosa.", MsgBoxStyle.Information, "Resultado")
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The controller holds a single file, so a package takes one file of the participant.
+    ''' </summary>
+    Private Sub ROII_incluirArchivo_Click(sender As Object, e As EventArgs) Handles ROII_incluirArchivo.Click
+        If ROII_reguladoCmbo.Text = "" Then
+            MsgBox("Debe seleccionar un Participante cuando adjunte un archivo de Operaciones Internacionales.", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf ArchOrigenTxt.Text = "" Then
+            MsgBox("Debe escoger un archivo de Operaciones Internacionales para remitir.", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf ArbolROII.Nodes.Count = 0 Then
+            MsgBox("Debe crear un paquete antes de adjuntar archivos de Operaciones Internacionales.", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf ArbolROII.Nodes(0).Nodes.Count > 0 Then
+            MsgBox("Ya existe un archivo en el paquete de Operaciones Internacionales.", MsgBoxStyle.Exclamation, "Atención")
+        ElseIf Not RolEntregaPaquete(CoRolParticipante, CShort(cntrlOperInter.coPaquete)) Then
+            MsgBox("El Participante seleccionado (" & CoParticipante & ") no está destinado a entregar el paquete seleccionado (" & cntrlOperInter.coPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+        ElseIf ValidarArchivoROII(cntrlOperInter, ArchOrigenTxt.Text, ROII_chk_usar_excel.Checked) Then
+            With ArbolROII.Nodes(0).Nodes.Add("idPaquete_" & cntrlOperInter.coPaquete & "_" & CoParticipante, ROII_reguladoCmbo.Text, 1, 2).Nodes
+                .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & ROII_paqueteCmbo.Text, 4, 3)
+                .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & cntrlOperInter.cantidadLineas, 4, 3)
+                .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA & ArchOrigenTxt.Text, 4, 3)
+            End With
+            numHijos = numHijos + 1
+            ArbolROII.ExpandAll()
+        End If
+    End Sub
+
+    Private Sub ROII_excluirArchivo_Click(sender As Object, e As EventArgs) Handles ROII_excluirArchivo.Click
+        If ArbolROII.SelectedNode IsNot Nothing AndAlso InStr(ArbolROII.SelectedNode.Name, "idPaquete") > 0 Then
+            If MsgBox("¿Desea excluir el archivo seleccionado del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
+                ArbolROII.SelectedNode.Remove()
+                cntrlOperInter.archivo = Nothing
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads the included file again, as the other tabs do, and writes the OI package to the
+    ''' destination folder.
+    ''' </summary>
+    Private Sub ROII_generarXML_Click(sender As Object, e As EventArgs) Handles ROII_generarXML.Click
+        If DirDestinoTxt.Text = "" Then
+            MsgBox("Debe especificar un directorio destino.", MsgBoxStyle.Exclamation, "Atención")
+        ElseIf Not Directory.Exists(DirDestinoTxt.Text) Then
+            MsgBox("El directorio destino no existe. Por favor, especifique un directorio válido.", MsgBoxStyle.Exclamation, "Atención")
+        ElseIf ArbolROII.Nodes.Count = 0 OrElse ArbolROII.Nodes(0).Nodes.Count = 0 Then
+            MsgBox("No ha incluido ningún archivo de Operaciones Internacionales al proyecto.", MsgBoxStyle.Exclamation, "Resultado")
+        Else
+            Dim ruta As String = Mid(ArbolROII.Nodes(0).Nodes(0).Nodes(2).Text, Len(DescNODORUTA) + 1)
+            If Not ValidarArchivoROII(cntrlOperInter, ruta, UCase(Path.GetExtension(ruta)) = extensionXLSX) Then Exit Sub
+
+            Dim destino As String = Trim(DirDestinoTxt.Text)
+            If Mid(destino, Len(destino)) <> "\" Then destino = destino & "\"
+            Dim archivoXML As String = destino & TIPOINFO_ROII & "_" & CoParticipante & "_" & cntrlOperInter.coRol & "_" & cntrlOperInter.periodicidad & "_" & cntrlOperInter.periodo & "_" & cntrlOperInter.fechaCorte.Year & ".xml"
+            If File.Exists(archivoXML) AndAlso MsgBox("El archivo destino ya existe, ¿desea sobreescribirlo?", MsgBoxStyle.YesNo, "Atención") <> MsgBoxResult.Yes Then Exit Sub
+
+            cntrlOperInter.generarXML().Save(archivoXML)
+            ControlBitacora.CrearBitacoraXMLOperacionesInternacionales(ARCH_RESULTADOS_XML, archivoXML)
+            ControlBitacora.AdjuntarTextoBitacora(ARCH_RESULTADOS_XML, "Archivo: " & archivoXML & vbCrLf & vbCrLf & " - Regulado o Producto: " & CoParticipante & vbCrLf &
+                                                  "   Código de Paquete: " & cntrlOperInter.coPaquete & vbCrLf & "   Número de Operaciones presentes: " & cntrlOperInter.cantidadLineas & vbCrLf)
+            ControlBitacora.MostrarBitacora(ARCH_RESULTADOS_XML)
+            ROII_borrarPaquete_Click(sender, e)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads the file with the Excel or the text reader and writes ConvertidorTXT.log. True when
+    ''' the library finds no fault; otherwise the log lists them by line, file-level ones first,
+    ''' and is shown.
+    ''' </summary>
+    Private Function ValidarArchivoROII(ByVal cntrl As NORREVAN.ROII.CntrlOperacionesInternacionales.CntrlOperacionesInternacionales, ByVal ruta As String, ByVal excel As Boolean) As Boolean
+        ControlBitacora.CrearBitacoraTXTOperacionesInternacionales(ARCH_RESULTADOS_TXT, ruta)
+        If excel Then cntrl.procesarArchivoExcel(ruta) Else cntrl.procesarArchivoTexto(ruta)
+        If cntrl.ErroresValidacion.Count = 0 Then Return True
+
+        For Each falta As KeyValuePair(Of String, String) In cntrl.getListaErroresOrdenada()
+            ControlBitacora.AdjuntarTextoBitacora(ARCH_RESULTADOS_TXT, If(falta.Key = NORREVAN.ROII.CntrlOperacionesInternacionales.Archivo.ARCHIVO_KEY, " - Archivo", ENC_LINEA & falta.Key) & ": " & falta.Value & FIN_LINEA)
+        Next
+        ControlBitacora.MostrarBitacora(ARCH_RESULTADOS_TXT)
+        Return False
+    End Function
+
+#End Region
+
 #Region "Inversiones de Empresas"
 
     Private Sub TBInversiones_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _TBInversiones_Button1.Click, _TBInversiones_Button2.Click, _TBInversiones_Button3.Click, _TBInversiones_Button4.Click, _TBInversiones_Button5.Click, _TBInversiones_Button6.Click, _TBInversiones_Button7.Click
