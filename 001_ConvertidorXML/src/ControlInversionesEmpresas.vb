@@ -990,7 +990,7 @@ Module ControlInversionesEmpresas
         For i As Short = 0 To nodos.Count - 1 'luego recorrer los nodos secundarios que contienen los paquetes
             ' Package nodes are recognized by "idPaquete" in their Name, and their children are
             ' read by position. Child 0 is "Ubicación: " plus the file path, and child 1 holds the
-            ' line count after its first colon. Child 2 holds the value at risk, and child 4 the
+            ' line count after its first colon. Child 2 holds the value at risk, and child 3 the
             ' capital requirement for roles 4 and 5.
             If InStr(nodos(i).Name, "idPaquete") > 0 Then ''buscar los nodos de paquetes para procesar, siempre tendrán esa característica textual 
                 rutaArchIE = CStr(Mid(nodos(i).Nodes(0).Text, Len("Ubicación: ") + 1))
@@ -1022,7 +1022,7 @@ Module ControlInversionesEmpresas
                     ValorRiesgo = Mid(nodos(i).Nodes(0).NextNode.NextNode.Text, Len("Valor en Riesgo: ") + 1)
                     If coRol = 4 Or coRol = 5 Then
                         'También aplica para Valores.
-                        RCapital = Mid(nodos(i).Nodes(0).NextNode.NextNode.NextNode.NextNode.Text, Len("Requerimiento de Capital: ") + 1)
+                        RCapital = Mid(nodos(i).Nodes(0).NextNode.NextNode.NextNode.Text, Len("Requerimiento de Capital: ") + 1)
 
                     End If
                     nodoRegulado = GenerarReguladoXMLInversiones(CoRegulado, coRol, ValorRiesgo, RCapital, inversionXML)
@@ -1112,16 +1112,13 @@ Module ControlInversionesEmpresas
         For fila As Integer = 1 To totalFilas
             For columna As Integer = 1 To totalColumnas
                 ' Every column but the last writes its text plus a tab, and an empty cell writes
-                ' only a tab. A row with a value in its last column therefore yields exactly
-                ' totalColumnas fields. When the last cell is empty, one more tab is written,
-                ' giving totalColumnas + 1 fields for cuenteNcolumnas.
+                ' only a tab, while the last writes only its text, so every row yields
+                ' totalColumnas fields, as a text line does.
                 If columna = totalColumnas Then
                     If hoja.Cells(fila, columna).Value IsNot Nothing Then
                         ' Text is the cell's displayed, formatted value, so dates reach
                         ' ValidarFecha in the format shown in the sheet.
                         escritor.Write(hoja.Cells(fila, columna).Text)
-                    Else
-                        escritor.Write(vbTab)
                     End If
                 Else
                     If hoja.Cells(fila, columna).Value IsNot Nothing Then

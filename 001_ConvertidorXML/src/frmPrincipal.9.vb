@@ -363,6 +363,28 @@ Partial Class frmPrincipal
 
     End Sub
     ''' <summary>
+    ''' Loads the periods and products of the chosen package, as CargarInversionesEmpresas does for
+    ''' the first one.
+    ''' </summary>
+    Private Sub PaqueteIECombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles PaqueteIECombo.SelectedIndexChanged
+        If PaqueteIECombo.SelectedIndex < 0 Then Exit Sub
+        Dim coPaquete As String = PaqueteIECombo.SelectedItem.Value
+        ControlAdminXML.CargarCombosIE(PeriodoIECombo, "PERSONALIZACION/PAQUETES/", coPaquete)
+        ControlAdminXML.CargarCombosIE(ProductosIECombo, "PERSONALIZACION/REGULADOS", coPaquete)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the cut-off date that validation reads: the period's month and day in the chosen year,
+    ''' as procesarArchivoIE builds it, whichever of the two is chosen last.
+    ''' </summary>
+    Private Sub PeriodoIECombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles PeriodoIECombo.SelectedIndexChanged, AnoIECombo.SelectedIndexChanged
+        If PeriodoIECombo.SelectedIndex < 0 OrElse AnoIECombo.SelectedIndex < 0 Then Exit Sub
+        Dim varFecha As Date = PeriodoIECombo.SelectedItem.Value
+        ControlAdminXML.FechaDeInversion = New Date(CInt(AnoIECombo.SelectedItem), varFecha.Month, varFecha.Day)
+        ControlInversionesEmpresas.establecerFechaCorte(ControlAdminXML.FechaDeInversion.ToString())
+    End Sub
+
+    ''' <summary>
     ''' Exit Function returns the default False, so this returns True only when package, period,
     ''' year and product are all chosen.
     ''' </summary>
@@ -452,7 +474,7 @@ Partial Class frmPrincipal
             End If
         End If
 
-        PaqueteIMCmbo.Enabled = False
+        PaqueteIECombo.Enabled = False
 
     End Sub
     Private Sub borrarPaqueteIE()
@@ -462,6 +484,7 @@ Partial Class frmPrincipal
             TBPrincipal.Items.Item(2).Enabled = True
             PeriodoIECombo.Enabled = True
             AnoIECombo.Enabled = True
+            PaqueteIECombo.Enabled = True
         End If
 
     End Sub
@@ -534,11 +557,11 @@ Partial Class frmPrincipal
                             End If
 
                             silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-                            Dim Periocidad As Short = ControlAdminXML.getPeriodicidadXPaqueteCartera(silaCed)
+                            Dim Periocidad As Short = ControlAdminXML.getPeriodicidadXPaqueteIE(silaCed)
                             ' A value of 0 means no project periodicity has been recorded yet.
                             ' Otherwise the chosen package must have the same periodicity.
-                            If ControlCarterasFondos.CoPeriodicidadProyecto > 0 Then
-                                If ControlCarterasFondos.CoPeriodicidadProyecto <> Periocidad Then
+                            If ControlInversionesEmpresas.CoPeriodicidadIE > 0 Then
+                                If ControlInversionesEmpresas.CoPeriodicidadIE <> Periocidad Then
                                     MsgBox("El paquete que desea agregar posee " &
                                            "periodicidad diferente a los paquetes incluidos en el proyecto." & vbCrLf &
                                            "Por favor, seleccione otro paquete.")
@@ -549,7 +572,7 @@ Partial Class frmPrincipal
                                 If ControlAdminXML.RolEntregaPaquete(rolReg, silaCed) Then
                                     If ControlInversionesEmpresas.validarArchivoIE(ArchOrigenTxt.Text,
                                                                                    ControlAdminXML.FechaDeInversion,
-                                                                                   Nothing, 0) Then
+                                                                                   Nothing, NumOperaciones) Then
 
                                         ' agrega el elemento inversion proyecto al arbol.
                                         Dim idNodoInv As String = "idPaquete_" & CStr(silaCed) & "_" & msgCartRep
@@ -564,14 +587,9 @@ Partial Class frmPrincipal
 
                                         If ArbolIE.Nodes.Count = 1 Then ' si es la primera inversión agregada al proyecto solamente
                                             silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-                                            ControlCarterasFondos.CoPeriodicidadProyecto = ControlAdminXML.getPeriodicidadXPaqueteCartera(silaCed)
+                                            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(silaCed)
                                         End If
 
-                                        ' Every line of the source file is counted, blank ones
-                                        ' included. A file with more than 32767 lines cannot fit
-                                        ' in a Short, so the conversion throws and the outer
-                                        ' handler reports it.
-                                        NumOperaciones = CType(System.IO.File.ReadLines(ArchOrigenTxt.Text).Count, Short)
                                         ' Images 1 and 2 are the normal and selected icons of an
                                         ' included file. Its detail nodes use 4 and 3.
                                         ArbolIE.Nodes.Find("idPadre", True)(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2)
