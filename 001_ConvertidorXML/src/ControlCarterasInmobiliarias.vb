@@ -364,8 +364,8 @@ Module ControlCarterasInmobiliarias
 
     ''' <summary>
     ''' Validates a delinquency file line by line in the same way as the tenants file, logging to
-    ''' ConvertidorTXT.log. This function has no fund cross-check step and does not look for extra
-    ''' columns.
+    ''' ConvertidorTXT.log. Once every line passes, each tenant and property must belong to the
+    ''' fund (ValidarEstructuraMorosidad). It does not look for extra columns.
     ''' </summary>
     Friend Function ValidarArchivoMorosidad(ByVal fechaCortePeriodoAValidar As Date, ByRef CoReg As String, ByVal ruta As String, _
                                             Optional ByRef cantLineas As Short = 0, _
@@ -419,6 +419,8 @@ Module ControlCarterasInmobiliarias
                 If numLinea = 0 Then
                     ControlBitacora.AdjuntarTextoBitacora("\ConvertidorTXT.log", " - No se permite cargar archivos sin líneas.")
                     ok = False
+                ElseIf ok Then
+                    ValidarEstructuraMorosidad(CoReg, paquete, mensajes)
                 End If
                 If mensajes <> "" Then
                     ok = False
@@ -749,9 +751,8 @@ noHas:
         Dim tupla1 As String
         Dim tupla2 As String
         listaInquilinos = "CODIGO_INQUILINO" & vbTab & "NOMBRE_INQUILINO" & vbCrLf & vbCrLf
-        ' Static, so the collection persists across calls: tenants added in an earlier call stay
-        ' in the list and are not added again.
-        Static inqXFondo As Collection = New Collection
+        ' Built for each call, so the list follows the configuration installed now.
+        Dim inqXFondo As Collection = New Collection
         Dim inq As clsInquilino
         Dim ckey As String
         For j = 0 To UBound(ControlAdminXML.tablaInquilinos) - 1
@@ -1448,9 +1449,6 @@ noValido:
         ' Despues de estos archivos se encuentra el paquete de información de cada fondo con cada uno de los inmuebles
         ' hasta tener los inquilinos de cada inmueble y si hay morosidad, entonces los datos de morosidad
         Dim mensajeValidacion As String = ""
-        Dim archInmuebles As String = ""
-        Dim archInquilinos As String = ""
-        Dim archMorosidad As String = ""
         Dim codPaquete As String = ""
         Dim nodoHoja As String = ""
         Dim nodo As TreeNode
@@ -1460,10 +1458,6 @@ noValido:
         Dim NodoRegulado As XmlNode
         Dim NodoPaquete As XmlNode
         Dim paqInmuebles As EntidadPaqInmobiliario
-        Dim paqInquilinos As EntidadPaqInquilinos
-        Dim paqMorosidad As EntidadPaqMorosidad
-        Dim resInquilinos As Boolean 'Resultado de la validación del archivo de inquilinos
-        Dim resMorosidad As Boolean
 
 
         ' reinicio del XML a exportar
@@ -1507,6 +1501,14 @@ noValido:
                 ' verificar si los archivos son correctos.  Volver a la exportación si no lo son.
                 ' tomar la información de carteras IM y colocarla en el XML
                 codPaquete = Mid(nodos(idx).Name, Len("idPaquete") + 1)
+                ' Each package starts with no files, packages or results of its own.
+                Dim archInmuebles As String = ""
+                Dim archInquilinos As String = ""
+                Dim archMorosidad As String = ""
+                Dim paqInquilinos As EntidadPaqInquilinos = Nothing
+                Dim paqMorosidad As EntidadPaqMorosidad = Nothing
+                Dim resInquilinos As Boolean = False 'Resultado de la validación del archivo de inquilinos
+                Dim resMorosidad As Boolean = False
                 nodoHoja = "idInfo" & codPaquete & "Inmuebles"
                 nodo = getSelectedIMNode(nodoHoja, nodos(idx).Nodes)
                 If nodo IsNot Nothing Then

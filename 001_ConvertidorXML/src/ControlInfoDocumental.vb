@@ -133,8 +133,8 @@ Module ControlInfoDocumental
 
         Static nombArchivo As String
         ' ValidarDocumento replaces this text on each rejection, so the return value holds only
-        ' the latest failure; with no failures it keeps what an earlier call left.
-        Static regErrs As String
+        ' the latest failure; each export starts with none.
+        Dim regErrs As String = ""
 
         'Para el xml
         Dim reguXML As XmlNode

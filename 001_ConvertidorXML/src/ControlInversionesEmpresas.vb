@@ -74,8 +74,8 @@ Module ControlInversionesEmpresas
     ''' <summary>
     ''' Validates a tab-separated holdings file line by line, logs every error to ConvertidorTXT.log
     ''' and fills PaqInversion with the lines that pass. It returns False when the file is missing,
-    ''' has another extension, cannot be opened, has no lines, or any line fails. For .xlsx,
-    ''' ProcesarArchivoExcel must run first.
+    ''' has another extension, cannot be opened, has no lines, or any line fails. An .xlsx is read
+    ''' through ProcesarArchivoExcel.
     ''' </summary>
     Public Function validarArchivoIE(ByRef ruta As String, ByRef feInversion As Date, Optional ByRef PaqInversion As EntidadPaqInversion = Nothing, Optional ByRef cantLineas As Short = 0) As Boolean
         ' rowInversion is a Short and holds at most 32,767. Counting past that throws
@@ -109,18 +109,11 @@ Module ControlInversionesEmpresas
 
                 End Try
             ElseIf UCase(Path.GetExtension(ruta)) = ".XLSX" Then
-                ' For .xlsx input the text comes from s, which ProcesarArchivoExcel filled with
-                ' tab-separated lines; the file at ruta itself is never opened here. Closing the
-                ' reader at the end of an earlier run also closes s, so a closed stream is rebuilt
-                ' from ToArray, which a MemoryStream still allows after closing. In both cases
-                ' reading restarts at position 0.
-                If s.CanRead Then
-                    s.Position = 0
-                Else
-                    s = New IO.MemoryStream(s.ToArray)
-                    s.Position = 0
-                End If
+                ' For .xlsx input ProcesarArchivoExcel turns the workbook at ruta into
+                ' tab-separated lines in s, which are read from position 0.
                 Try
+                    ProcesarArchivoExcel(ruta)
+                    s.Position = 0
                     'cargar el archivo linea a linea desde un streamReader
                     leerArch = New StreamReader(s)
 
@@ -1106,7 +1099,7 @@ Module ControlInversionesEmpresas
         Dim hoja As ExcelWorksheet = libro.Worksheets.First()
         Dim totalColumnas As Integer = hoja.Dimension.[End].Column
         Dim totalFilas As Integer = hoja.Dimension.[End].Row
-        ' Each call replaces s, so validarArchivoIE sees only the most recently loaded workbook.
+        ' Each call replaces s with the lines of this workbook.
         s = New IO.MemoryStream
         Dim escritor As New StreamWriter(s)
         For fila As Integer = 1 To totalFilas

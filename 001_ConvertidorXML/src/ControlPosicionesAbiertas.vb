@@ -1356,6 +1356,10 @@ Module ControlPosicionesAbiertas
 
         End If
 
+        'Copiar el Código ISIN
+        carteraOK.CoISIN = Trim(cartera.CoISIN)
+        carteraOK.IsCoISINNull = False
+
 
         Return ArchivoPAOK
 

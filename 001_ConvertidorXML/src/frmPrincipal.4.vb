@@ -99,6 +99,8 @@ Partial Friend Class frmPrincipal
                     ' reads it back from ControlAdminXML.
                     ControlAdminXML.FechaDeCartera = FechaCartera.Value
                     ArbolXML.Nodes.Clear()
+                    ' The new project takes the periodicity of its first file.
+                    ControlCarterasFondos.CoPeriodicidadProyecto = 0
                     ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), 5, 5)
                     ArbolXML.Nodes("idPadre").Expand()
                     ArbolXML.SelectedNode = ArbolXML.Nodes("idPadre")
@@ -108,17 +110,18 @@ Partial Friend Class frmPrincipal
                     ' The portfolio date is locked once the package exists, so every file added
                     ' later is validated against the same date.
                     FechaCartera.Enabled = False
-                    TBPrincipal.Items(2).Enabled = False
+                    TBPrincipal.Items(1).Enabled = False
                 End If
             Else
                 ControlAdminXML.FechaDeCartera = FechaCartera.Value
                 ArbolXML.Nodes.Clear()
+                ControlCarterasFondos.CoPeriodicidadProyecto = 0
                 ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), 5, 5)
                 ArbolXML.Nodes("idPadre").Expand()
                 ArbolXML.SelectedNode = ArbolXML.Nodes("idPadre")
                 Me.numHijos = 1
                 FechaCartera.Enabled = False
-                TBPrincipal.Items(2).Enabled = False
+                TBPrincipal.Items(1).Enabled = False
             End If
         End If
     End Sub
@@ -145,7 +148,7 @@ Partial Friend Class frmPrincipal
                     ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(idpaquete)
                     ControlCarterasInmobiliarias.NuPeriodoProyectoIM = CShort(Split(PeriodoIMCmbo.Text, ":")(0))
                     ControlCarterasInmobiliarias.NuAnoProyectoIM = AnoIMCmbo.Text
-                    TBPrincipal.Items(2).Enabled = False
+                    TBPrincipal.Items(1).Enabled = False
                 End If
             Else
                 ArbolIM.Nodes.Clear()
@@ -160,7 +163,7 @@ Partial Friend Class frmPrincipal
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(idpaquete)
                 ControlCarterasInmobiliarias.NuPeriodoProyectoIM = CShort(Split(PeriodoIMCmbo.Text, ":")(0))
                 ControlCarterasInmobiliarias.NuAnoProyectoIM = AnoIMCmbo.Text
-                TBPrincipal.Items(2).Enabled = False
+                TBPrincipal.Items(1).Enabled = False
             End If
             ' This also runs when the user cancels the replacement prompt, so the package combo is
             ' locked whenever the checks above pass.

@@ -581,6 +581,19 @@ exceptionArchivoConExistente:
 
 #Region "Excluir Archivo"
     ''' <summary>
+    ''' Removes a node and, when the selection was in it, selects the node that Windows selects in
+    ''' its place: the next sibling, else the parent, else the previous sibling. Mono leaves none,
+    ''' or the removed node, selected, and the next Excluir would then fail.
+    ''' </summary>
+    Private Sub QuitarNodo(ByVal nodo As TreeNode)
+        Dim arbol As TreeView = nodo.TreeView
+        Dim seleccionado As TreeNode = arbol.SelectedNode
+        Dim siguiente As TreeNode = If(nodo.NextNode, If(nodo.Parent, nodo.PrevNode))
+        nodo.Remove()
+        If seleccionado IsNot Nothing AndAlso seleccionado.TreeView Is Nothing Then arbol.SelectedNode = siguiente
+    End Sub
+
+    ''' <summary>
     ''' Removes a whole portfolio from ArbolXML after confirmation. Only nodes whose name contains
     ''' "idPaquete" qualify, and their children go with them.
     ''' </summary>
@@ -591,7 +604,7 @@ exceptionArchivoConExistente:
             If InStr(ArbolXML.SelectedNode.Name, "idPaquete", CompareMethod.Binary) <> 0 Then
                 ' Nothing is removed unless the user confirms.
                 If MsgBox("¿Desea excluir la cartera seleccionada del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                    ArbolXML.SelectedNode.Remove()
+                    QuitarNodo(ArbolXML.SelectedNode)
                 End If
             End If
         End If
@@ -615,29 +628,29 @@ exceptionArchivoConExistente:
                         ' Two children means the Paq node plus this file, so removing the package
                         ' removes both. Example: Paq plus Inmuebles leaves nothing worth keeping.
                         If (ArbolIM.SelectedNode.Parent.GetNodeCount(False) = 2) Then
-                            nodoPadre.Remove()
+                            QuitarNodo(nodoPadre)
                         Else
                             ' With three or more children, only the file goes. The package is then
                             ' kept while any file remains.
                             If (InStr(nodoSeleccionado.Name, "Inmuebles", CompareMethod.Binary) > 0) Then 'es un archivo de IM y debe eliminarse correctamente
-                                ArbolIM.SelectedNode.Remove()
+                                QuitarNodo(ArbolIM.SelectedNode)
                                 ' Only the Paq node remains, so the package goes too.
                                 If (nodoPadre.GetNodeCount(False) = 1) Then
-                                    nodoPadre.Remove()
+                                    QuitarNodo(nodoPadre)
                                 End If
                             ElseIf (InStr(nodoSeleccionado.Name, "Inquilinos", CompareMethod.Binary) > 0) Then 'es un archivo de IQ y debe eliminarse correctamente
                                 ' Same rule as the property branch: drop the package if only its
                                 ' Paq node is left.
-                                ArbolIM.SelectedNode.Remove()
+                                QuitarNodo(ArbolIM.SelectedNode)
                                 If (nodoPadre.GetNodeCount(False) = 1) Then
-                                    nodoPadre.Remove()
+                                    QuitarNodo(nodoPadre)
                                 End If
                             Else 'es un archivo de morosidad y debe eliminarse correctamente, con una segunda validación adicional
                                 ' Any other non-Paq node is treated as the delinquency entry,
                                 ' whether a file or the declaration.
-                                ArbolIM.SelectedNode.Remove()
+                                QuitarNodo(ArbolIM.SelectedNode)
                                 If (nodoPadre.GetNodeCount(False) = 1) Then 'NO DEBE SUCEDER
-                                    nodoPadre.Remove()
+                                    QuitarNodo(nodoPadre)
                                 End If
                             End If
                         End If

@@ -65,8 +65,9 @@ Partial Class frmPrincipal
 
             FechaCartera.Enabled = True
 
-            ' The toolbar item is addressed by position, meaning the third item of TBPrincipal.
-            TBPrincipal.Items(2).Enabled = True
+            ' The toolbar item is addressed by position: the second item of TBPrincipal is the
+            ' configuration update button.
+            TBPrincipal.Items(1).Enabled = True
 
         End If
 
@@ -81,8 +82,9 @@ Partial Class frmPrincipal
 
             PeriodoIMCmbo.Enabled = True
             AnoIMCmbo.Enabled = True
-            ' The toolbar item is addressed by position, meaning the third item of TBPrincipal.
-            TBPrincipal.Items(2).Enabled = True
+            ' The toolbar item is addressed by position: the second item of TBPrincipal is the
+            ' configuration update button.
+            TBPrincipal.Items(1).Enabled = True
             PaqueteIMCmbo.Enabled = True
 
         End If
@@ -429,7 +431,7 @@ InsertaNodo:
 
                     If MsgBox("¿Desea excluir el documento seleccionado del proyecto?", _
                     MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                        ArbolDocs.SelectedNode.Remove()
+                        QuitarNodo(ArbolDocs.SelectedNode)
                     End If
                 End If
             End If

@@ -248,11 +248,12 @@ Partial Friend Class frmPrincipal
 
                 If permisoOK Then
                     If ControlAdminXML.RolEntregaPaquete(idCodRolParticipante, idCodPaquete) Then
-                        ' When no node has this key, the lookup returns Nothing and reading Index
+                        ' The participant nodes sit under idPadre, so the whole tree is searched.
+                        ' When no node has this key, Find returns no node and reading the first
                         ' raises an error. That error sends control to the handler, which adds the
                         ' node. Key example: package 12 and custodian "045" give
                         ' "idPaquete_12_045".
-                        If ArbolPA.Nodes("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio).Index < 0 Then
+                        If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                             MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                             Exit Sub
                         End If
@@ -300,7 +301,7 @@ errConstruirSintaxisQuery:
             ' InStr returns the match position, so any nonzero value counts as True.
             If InStr(ArbolPA.SelectedNode.Name, "idPaquete") Then
                 If MsgBox("¿Desea excluir el archivo seleccionado del proyecto?", MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton1, "Confirmación") = MsgBoxResult.Yes Then
-                    ArbolPA.SelectedNode.Remove()
+                    QuitarNodo(ArbolPA.SelectedNode)
                 End If
             End If
         End If
@@ -318,7 +319,7 @@ errConstruirSintaxisQuery:
 
                     Try
                         ' Errors during removal are caught and not reported.
-                        ArbolAuxiliarCustodia.SelectedNode.Remove()
+                        QuitarNodo(ArbolAuxiliarCustodia.SelectedNode)
                     Catch ex As Exception
 
                     End Try
@@ -463,7 +464,7 @@ errConstruirSintaxisQuery:
                 If ControlAdminXML.RolEntregaPaquete(idCodRolParticipante, idCodPaquete) Then
                     ' As in iIncluirArchivoPA, a missing key makes this line raise the error that
                     ' leads to the handler adding the node.
-                    If ArbolPA.Nodes("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio).Index < 0 Then
+                    If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                         MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                         Exit Sub
                     End If

@@ -456,7 +456,7 @@ Partial Class frmPrincipal
             ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
             ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
         Else
-            TBPrincipal.Items.Item(2).Enabled = False
+            TBPrincipal.Items.Item(1).Enabled = False
             If MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then
                 ArbolIE.Nodes.Clear()
                 ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, 5, 5)
@@ -470,7 +470,7 @@ Partial Class frmPrincipal
                 ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
                 ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
                 ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
-                TBPrincipal.Items.Item(2).Enabled = False
+                TBPrincipal.Items.Item(1).Enabled = False
             End If
         End If
 
@@ -481,7 +481,7 @@ Partial Class frmPrincipal
 
         If MsgBox("¿Desea borrar el paquete actual?", MsgBoxStyle.YesNo, "Eliminar Paquete") = MsgBoxResult.Yes Then
             ArbolIE.Nodes.Clear()
-            TBPrincipal.Items.Item(2).Enabled = True
+            TBPrincipal.Items.Item(1).Enabled = True
             PeriodoIECombo.Enabled = True
             AnoIECombo.Enabled = True
             PaqueteIECombo.Enabled = True
@@ -499,11 +499,6 @@ Partial Class frmPrincipal
             Exit Sub
         End If
 
-        ' Tab index 6 is hard-coded. When the Excel option is on, the workbook is converted before
-        ' validation reads the path, so moving that tab changes whether conversion happens.
-        If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
-            ControlInversionesEmpresas.ProcesarArchivoExcel(ArchOrigenTxt.Text.Trim())
-        End If
         ' A failed validation shows the TXT log, not the XML log used after processing.
         If ControlInversionesEmpresas.validarArchivoIE(ArchOrigenTxt.Text.Trim(), ControlAdminXML.FechaDeInversion, Nothing, 0) Then
             MsgBox("La validación del archivo de Inversiones ha sido exitosa.", MsgBoxStyle.Information, "Resultado")
@@ -529,12 +524,6 @@ Partial Class frmPrincipal
             If ArchOrigenTxt.Text = "" Then
                 MsgBox("Debe especificar un archivo de origen a incluir.", MsgBoxStyle.Exclamation, "Atención")
                 Exit Sub
-            End If
-
-            ' The Excel conversion runs before any package or field check. It happens even when
-            ' the inclusion is later refused.
-            If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
-                ControlInversionesEmpresas.ProcesarArchivoExcel(ArchOrigenTxt.Text.Trim())
             End If
 
             If ArbolIE.Nodes.Count > 0 Then
@@ -675,7 +664,7 @@ Partial Class frmPrincipal
             ' key contains "idPaquete" can be removed, so the root and its detail lines stay.
             If InStr(ArbolIE.SelectedNode.Name, "idPaquete") Then
                 If MsgBox("¿Desea excluir la inversión seleccionada del proyecto?", MsgBoxStyle.YesNo, "Confirmación") = MsgBoxResult.Yes Then
-                    ArbolIE.SelectedNode.Remove()
+                    QuitarNodo(ArbolIE.SelectedNode)
                 End If
             End If
 

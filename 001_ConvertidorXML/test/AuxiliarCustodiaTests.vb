@@ -90,6 +90,8 @@ Public Class AuxiliarCustodiaTests
         Ventana.ArbolAuxiliarCustodia.SelectedNode = Ventana.ArbolAuxiliarCustodia.Nodes.Find("idPaquete_6_SAFI01", True)(0)
         Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoAuxiliarCustodia"))
         Assert.Equal(0, Ventana.ArbolAuxiliarCustodia.Nodes(0).Nodes.Count)
+        Assert.Equal("idPadre", Ventana.ArbolAuxiliarCustodia.SelectedNode.Name)
+        Assert.Empty(Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoAuxiliarCustodia")))
     End Sub
 
 End Class

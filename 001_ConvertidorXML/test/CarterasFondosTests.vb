@@ -50,6 +50,7 @@ Public Class CarterasFondosTests
         NuevoPaquete()
         Assert.Equal("Carteras de SAFI01 para la fecha 30/11/2026", Ventana.ArbolXML.Nodes("idPadre").Text)
         Assert.False(Ventana.FechaCartera.Enabled)
+        Assert.False(Ventana._TBPrincipal_Button2.Enabled)
     End Sub
 
     <Fact>
@@ -60,6 +61,7 @@ Public Class CarterasFondosTests
 
         Assert.Equal(0, Ventana.ArbolXML.Nodes.Count)
         Assert.True(Ventana.FechaCartera.Enabled)
+        Assert.True(Ventana._TBPrincipal_Button2.Enabled)
     End Sub
 
     <Fact>
@@ -72,6 +74,8 @@ Public Class CarterasFondosTests
 
     <Fact>
     Public Sub IncluirArchivoAgregaUnNodoPorReguladoDelPaquete()
+        ' As a project of another periodicity leaves it.
+        ControlCarterasFondos.CoPeriodicidadProyecto = 4
         NuevoPaquete()
 
         Assert.Empty(Incluir(0, Archivo(".txt", LineaBuena, LineaBuena), "125.5", "300"))
@@ -118,6 +122,8 @@ Public Class CarterasFondosTests
         Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivo"))
 
         Assert.Equal(0, Ventana.ArbolXML.Nodes(0).Nodes.Count)
+        Assert.Equal("idPadre", Ventana.ArbolXML.SelectedNode.Name)
+        Assert.Empty(Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivo")))
     End Sub
 
     <Fact>

@@ -62,6 +62,7 @@ Public Class DocumentosTests
         Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoDoc"))
 
         Assert.Equal(0, Ventana.ArbolDocs.Nodes(0).Nodes.Count)
+        Assert.Empty(Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoDoc")))
     End Sub
 
     <Fact>
@@ -81,6 +82,25 @@ Public Class DocumentosTests
         Assert.Equal(Path.GetFileName(documento), paquete("NO_ARCHIVO").InnerText)
         Assert.Equal(File.ReadAllBytes(documento), Convert.FromBase64String(paquete("CONTENIDO").InnerText))
         Assert.Contains("Número de documentos exportados: 1", Bitacora(ARCH_RESULTADOS_XML))
+    End Sub
+
+    <Fact>
+    Public Sub UnaExportacionRechazadaNoAfectaALaSiguiente()
+        NuevoPaquete()
+        Dim cambiado As String = Archivo(".pdf", "%PDF-1.4 informe")
+        Incluir(cambiado)
+        File.WriteAllBytes(cambiado, New Byte() {})
+        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(salida)
+        Ventana.DirDestinoTxt.Text = salida
+        Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoDoc"))
+        Assert.Contains("No se permite incluir documentos con longitud de cero bytes.", Bitacora(ARCH_RESULTADOS_XML))
+
+        NuevoPaquete()
+        Incluir(Archivo(".pdf", "%PDF-1.4 informe"))
+        Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoDoc"))
+
+        Assert.True(File.Exists(Path.Combine(salida, "ID_SAFI01_5_5_2_" & Now.Year & ".xml")))
     End Sub
 
 End Class

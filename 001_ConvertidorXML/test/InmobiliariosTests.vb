@@ -98,6 +98,15 @@ Public Class InmobiliariosTests
     End Sub
 
     <Fact>
+    Public Sub LaMorosidadSoloAdmiteInquilinosDelFondo()
+        Assert.False(ControlCarterasInmobiliarias.ValidarArchivoMorosidad(FechaCorte, "FINM01", Archivo(".txt", Moroso, Moroso.Replace("1001" & vbTab & "101", "2001" & vbTab & "201")), 0, Nothing))
+
+        Dim log As String = Bitacora(ARCH_RESULTADOS_TXT)
+        Assert.Contains(" - Línea 2: El Inquilino Moroso código 2001 no renta el inmueble código 201 para FINM01", log)
+        Assert.DoesNotContain("Línea 1", log)
+    End Sub
+
+    <Fact>
     Public Sub IncluirLosTresArchivosYGenerarElXml()
         NuevoPaquete(0)
         Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
@@ -131,6 +140,30 @@ Public Class InmobiliariosTests
 
         Assert.Null(paquete.Nodes("idInfoFINM01Inmuebles"))
         Assert.NotNull(paquete.Nodes("idInfoFINM01Morosidad"))
+        Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoIM"))
+        Assert.Equal(0, Ventana.ArbolIM.Nodes(0).Nodes.Count)
+        Assert.Equal("idPadre", Ventana.ArbolIM.SelectedNode.Name)
+    End Sub
+
+    <Fact>
+    Public Sub UnFondoSinMorosidadNoSeExportaConLaDeOtro()
+        NuevoPaquete(0)
+        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
+        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
+        Ejecutar("iIncluirArchivoMOROSIDAD", Archivo(".txt", Moroso))
+        Ventana.FondosInmobiliariosCmbo.SelectedIndex = 1
+        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", "201" & vbTab & "800000" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "800000" & vbTab & "0" & vbTab & "100",
+                                                 "202" & vbTab & "300000" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "300000" & vbTab & "0" & vbTab & "0"))
+        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", "2001" & vbTab & "201" & vbTab & "4000" & vbTab & "500" & vbTab))
+        Assert.Equal(3, Ventana.ArbolIM.Nodes.Find("idPaqueteFINM02", True)(0).Nodes.Count)
+        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(salida)
+        Ventana.DirDestinoTxt.Text = salida
+
+        Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoInmobiliario"))
+
+        Assert.Contains(" - Para FINM02 se debe proveer un archivo de Morosidad", Bitacora(ARCH_RESULTADOS_XML))
+        Assert.Empty(Directory.GetFiles(salida))
     End Sub
 
     <Fact>
@@ -141,6 +174,12 @@ Public Class InmobiliariosTests
         Assert.Contains("FINM01" & vbTab & "Fondo Inmobiliario Uno" & vbTab & "101" & vbTab & "Edificio Central", inmueblesLista)
         Assert.Contains("FINM02" & vbTab & "Fondo Inmobiliario Dos" & vbTab & "202" & vbTab & "Lote Oeste", inmueblesLista)
         Assert.Contains("1003", inquilinosLista)
+        Dim desc As String = ""
+        Assert.True(Instalar(Archivo(".config", File.ReadAllText(Path.Combine(Carpeta, "Datos", "Regulados.config")).Replace("1003", "1009")), desc), desc)
+        inquilinosLista = ControlCarterasInmobiliarias.ObtenerListaInquilinos()
+        Assert.True(Instalar(Path.Combine(Carpeta, "Datos", "Regulados.config"), desc), desc)
+        Assert.Contains("1009", inquilinosLista)
+        Assert.DoesNotContain("1003", inquilinosLista)
     End Sub
 
 End Class

@@ -96,6 +96,8 @@ Public Class InversionesEmpresasTests
         Ventana.ArbolIE.SelectedNode = empresa
         Ejecutar("excluirArchivoIE", 1, "x")
         Assert.Equal(0, Ventana.ArbolIE.Nodes(0).Nodes.Count)
+        Assert.Equal("idPadre", Ventana.ArbolIE.SelectedNode.Name)
+        Assert.Empty(Ejecutar("excluirArchivoIE", 1, "x"))
 
         Ejecutar("incluirArchivoIEVacio", 1, "")
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 0", Ventana.ArbolIE.Nodes.Find("idPaquete_7_EMP01", True)(0).Nodes(1).Text)
@@ -121,26 +123,46 @@ Public Class InversionesEmpresasTests
         Assert.Contains("Número de archivos de inversiones exportadas: 2", Bitacora(ARCH_RESULTADOS_XML))
     End Sub
 
-    <Fact>
-    Public Sub UnLibroDeExcelSeValidaEIncluyeComoElTexto()
-        Dim libro As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xlsx")
-        Using paquete As New ExcelPackage(New FileInfo(libro))
+    ''' <summary>
+    ''' A workbook whose first sheet holds the given lines, one cell per field.
+    ''' </summary>
+    Private Function Libro(ByVal ParamArray filas() As String) As String
+        Dim ruta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xlsx")
+        Using paquete As New ExcelPackage(New FileInfo(ruta))
             Dim hoja = paquete.Workbook.Worksheets.Add("Inversiones")
-            For f As Integer = 0 To 1
-                Dim campos() As String = Lineas(f).Split(vbTab)
+            For f As Integer = 0 To filas.Length - 1
+                Dim campos() As String = filas(f).Split(vbTab)
                 For c As Integer = 0 To 9
                     If campos(c) <> "" Then hoja.Cells(f + 1, c + 1).Value = campos(c)
                 Next
             Next
             paquete.Save()
         End Using
+        Return ruta
+    End Function
+
+    <Fact>
+    Public Sub CadaLibroDeExcelSeLeeDeSuPropioArchivo()
+        Dim libroEmpresa As String = Libro(Lineas)
+        Dim libroSAFI As String = Libro(Lineas(1))
         NuevoPaquete()
         Ventana.IE_chk_usar_excel.Checked = True
 
-        Assert.Equal(New String() {"La validación del archivo de Inversiones ha sido exitosa."}, Ejecutar("validarArchivoIE", 1, libro).ToArray())
-        Ejecutar("incluirArchivoIE", 1, libro)
-
+        Assert.Equal(New String() {"La validación del archivo de Inversiones ha sido exitosa."}, Ejecutar("validarArchivoIE", 1, libroEmpresa).ToArray())
+        Ejecutar("incluirArchivoIE", 1, libroEmpresa)
+        Ventana.IE_chk_usar_excel.Checked = False
+        Ejecutar("incluirArchivoIE", 0, libroSAFI, "250")
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 2", Ventana.ArbolIE.Nodes.Find("idPaquete_7_EMP01", True)(0).Nodes(1).Text)
+        Assert.Equal("Cantidad de Operaciones presentes en el archivo: 1", Ventana.ArbolIE.Nodes.Find("idPaquete_7_SAFI01", True)(0).Nodes(1).Text)
+        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(salida)
+        Ventana.DirDestinoTxt.Text = salida
+
+        Responder(DialogResult.Yes, Sub() Llamar("procesarArchivoIE"))
+
+        Dim xml As New XmlDocument
+        xml.Load(Path.Combine(salida, "IE_SAFI01_5_4_3_" & Ventana.AnoIECombo.Text & ".xml"))
+        Assert.Equal({"EMP01:2", "SAFI01:1"}, xml.SelectNodes("INVERSIONESEMPRESAS/REGULADO").Cast(Of XmlNode).Select(Function(r) r("CO_REGULADO").InnerText & ":" & r.SelectNodes("PAQUETE/LINEA_INVERSION").Count).ToArray())
     End Sub
 
 End Class

@@ -105,7 +105,7 @@ Public Class OperacionesInternacionalesTests
         Dim libro As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xlsx")
         Using paquete As New ExcelPackage(New FileInfo(libro))
             Dim hoja = paquete.Workbook.Worksheets.Add("Operaciones")
-            Dim fila() As Object = {"OP1", "1", FechaCorte, New Date(2026, 12, 2), "1", "US0378331005", 1000, 1500.25, 100, "3", "3-101-123456", Nothing, "USD", "Custodio X", "Broker Y"}
+            Dim fila() As Object = {"OP1", "1", FechaCorte, New Date(2026, 12, 2), "1", "US0378331005", 1000.5, 1500.25, 100, "3", "3-101-123456", Nothing, "USD", "Custodio X", "Broker Y"}
             For c As Integer = 1 To 15
                 hoja.Cells(1, c).Value = "Campo " & c
                 hoja.Cells(2, c).Value = fila(c - 1)
@@ -126,6 +126,7 @@ Public Class OperacionesInternacionalesTests
         Dim xml As New XmlDocument
         xml.Load(Path.Combine(salida, "OI_SAFI01_5_3_11_2026.xml"))
         Assert.Equal("1500.25", xml.SelectSingleNode("//LINEA_OPERACION/MO_TRANSADO").InnerText)
+        Assert.Equal("1000.5", xml.SelectSingleNode("//LINEA_OPERACION/MO_FACIAL").InnerText)
         Assert.Contains("Número de Operaciones presentes: 1", Bitacora(ARCH_RESULTADOS_XML))
         Assert.Equal(0, Ventana.ArbolROII.Nodes.Count)
     End Sub

@@ -72,6 +72,19 @@ Public Class PosicionesAbiertasTests
         Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoPA"))
 
         Assert.Equal(0, Ventana.ArbolPA.Nodes(0).Nodes.Count)
+        Assert.Equal("idPadre", Ventana.ArbolPA.SelectedNode.Name)
+        Assert.Empty(Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoPA")))
+    End Sub
+
+    <Fact>
+    Public Sub UnParticipanteSoloTieneUnNodoPorPaquete()
+        NuevoPaquete()
+        Assert.Empty(Ejecutar("iIncluirArchivoPA", 0, Archivo(".txt", LineaBuena)))
+        Assert.Empty(Ejecutar("iIndicarCeroOperaciones", 1, ""))
+
+        Assert.Contains("Ya existe un nodo para el Participante/Producto seleccionado.", Ejecutar("iIncluirArchivoPA", 0, Archivo(".txt", LineaBuena)))
+        Assert.Contains("Ya existe un nodo para el Participante/Producto seleccionado.", Ejecutar("iIndicarCeroOperaciones", 1, ""))
+        Assert.Equal(2, Ventana.ArbolPA.Nodes(0).Nodes.Count)
     End Sub
 
     <Fact>
@@ -91,6 +104,7 @@ Public Class PosicionesAbiertasTests
         Dim regulados As XmlNodeList = xml.SelectNodes("INFORMACIONPOSICIONESABIERTASPLAZO/REGULADO")
         Assert.Equal({"SAFI01", "FONDO01"}, regulados.Cast(Of XmlNode).Select(Function(r) r("CO_REGULADO").InnerText).ToArray())
         Assert.Equal(2, regulados(0).SelectNodes("PAQUETE/LINEA_POS_ABIERTA").Count)
+        Assert.Equal("CRG0000B12H1", regulados(0).SelectSingleNode("PAQUETE/LINEA_POS_ABIERTA/CO_ISIN").InnerText)
         Assert.Equal(0, regulados(1).SelectNodes("PAQUETE/LINEA_POS_ABIERTA").Count)
         Assert.Contains("No hay Operaciones Abiertas a Plazo que reportar.", Bitacora(ARCH_RESULTADOS_XML))
     End Sub

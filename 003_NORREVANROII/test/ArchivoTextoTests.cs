@@ -36,7 +36,7 @@ namespace NORREVAN.ROII.Tests
         public void ArchivoValidoGeneraElXmlDelPaquete()
         {
             var cntrl = Controlador();
-            cntrl.procesarArchivoTexto(Archivo(".txt", LineaBuena, LineaBuena.Replace("OP1", "OP2")));
+            cntrl.procesarArchivoTexto(Archivo(".txt", LineaBuena, LineaBuena.Replace("OP1", "OP2").Replace("\t1000\t", "\t1000,5\t")));
 
             Assert.Empty(cntrl.ErroresValidacion);
             Assert.Equal(2, cntrl.cantidadLineas);
@@ -48,6 +48,7 @@ namespace NORREVAN.ROII.Tests
             Assert.Equal(2, lineas.Count);
             Assert.Equal("2026-11-30", lineas[0]["FE_NEGOCIACION"].InnerText);
             Assert.Equal("1500", lineas[0]["MO_TRANSADO"].InnerText);
+            Assert.Equal("1000.5", lineas[1]["MO_FACIAL"].InnerText);
             Assert.Null(lineas[0]["NO_NOMBRE_RAZON"]);
         }
 
@@ -59,12 +60,14 @@ namespace NORREVAN.ROII.Tests
                 LineaBuena,
                 LineaBuena.Replace("OP1\t1\t2026-11-30", "OP2\t1\t2026-11-29"),
                 LineaBuena.Replace("OP1", "OP3").Replace("USD", "XYZ"),
-                "OP4\t1\t2026-11-30"));
+                "OP4\t1\t2026-11-30",
+                LineaBuena.Replace("OP1", "OP5").Replace("\t1000\t", "\t1,12345\t")));
 
             var errores = cntrl.getListaErroresOrdenada();
             Assert.Contains(errores, e => e.Key == "2" && e.Value.Contains("fecha de corte"));
             Assert.Contains(errores, e => e.Key == "3" && e.Value.Contains("ISO 4217"));
             Assert.Contains(errores, e => e.Key == "4" && e.Value.Contains("cantidad de campos"));
+            Assert.Contains(errores, e => e.Key == "5" && e.Value.Contains("la parte decimal hasta 4 dígitos"));
             Assert.DoesNotContain(errores, e => e.Key == "1");
         }
 

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using NORREVAN.ROII.CapaDatos.Modelos;
 using OfficeOpenXml;
@@ -88,7 +89,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
                     // empty string.
                     if (datos.Cells[i, 7].Value != null)
                     {
-                        operacionActual.valorFacial = datos.Cells[i, 7].Value.ToString();
+                        operacionActual.valorFacial = Convert.ToString(this.getDecimal(datos.Cells[i, 7].Value), CultureInfo.InvariantCulture);
                     }
                     operacionActual.valorTransado = this.getDecimal(datos.Cells[i,8].Value);
                     operacionActual.precio = this.getDecimal(datos.Cells[i,9].Value);

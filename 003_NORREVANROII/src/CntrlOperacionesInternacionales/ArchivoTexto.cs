@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.IO;
 
@@ -101,9 +102,9 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
                         operacion.codigoISIN = campos[5];
                         break;
                     case 6:
-                        // Parsed and converted back to text, so the scale check sees the parsed
-                        // decimal; unparsed text stays as is.
-                        operacion.valorFacial = getDecimal(campos[6]).ToString();
+                        // Parsed and converted back to culture-invariant text, as the XML holds
+                        // it, so the scale check sees the parsed decimal; unparsed text stays as is.
+                        operacion.valorFacial = Convert.ToString(getDecimal(campos[6]), CultureInfo.InvariantCulture);
                         break;
                     case 7:
                         operacion.valorTransado = getDecimal(campos[7]);

@@ -1,4 +1,6 @@
+using System;
 using System.ComponentModel.DataAnnotations;
+using System.Globalization;
 
 namespace NORREVAN.ROII.CapaDatos.DataAnnotations
 {
@@ -10,7 +12,8 @@ namespace NORREVAN.ROII.CapaDatos.DataAnnotations
 
         /// <summary>
         /// Null and non-numeric input pass; only a value that parses as decimal must be strictly
-        /// positive, so zero fails.
+        /// positive, so zero fails. Values are read culture-invariant, as the readers and the XML
+        /// hold the facial value.
         /// </summary>
         public override bool IsValid(object value)
         {
@@ -18,7 +21,7 @@ namespace NORREVAN.ROII.CapaDatos.DataAnnotations
             if (value == null)
                 return true;
             decimal number;
-            if (decimal.TryParse(value.ToString(), out number))
+            if (decimal.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Number, CultureInfo.InvariantCulture, out number))
             {
                 return number > 0;
             }

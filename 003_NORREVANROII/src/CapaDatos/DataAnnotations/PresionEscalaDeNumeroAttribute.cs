@@ -1,3 +1,4 @@
+using System;
 using System.ComponentModel.DataAnnotations;
 using System.Globalization;
 using System.Data.SqlTypes;
@@ -16,7 +17,8 @@ namespace NORREVAN.ROII.CapaDatos.DataAnnotations
 
         /// <summary>
         /// Null or non-numeric text passes here so Required and Decimal report those cases; only
-        /// the digit counts are checked.
+        /// the digit counts are checked. Values are read culture-invariant, as the readers and the
+        /// XML hold the facial value.
         /// </summary>
         public override bool IsValid(object value)
         {
@@ -24,7 +26,7 @@ namespace NORREVAN.ROII.CapaDatos.DataAnnotations
             if (value == null)
                 return true;
             decimal dev;
-            bool esDecimal = decimal.TryParse(value.ToString(), out dev);
+            bool esDecimal = decimal.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Number, CultureInfo.InvariantCulture, out dev);
             if (!esDecimal)
                 return true;
 
