@@ -83,7 +83,7 @@ Public Class AuxiliarCustodiaTests
         Dim xml As New XmlDocument
         xml.Load(Path.Combine(salida, "AC_SAFI01_5_3_334_2026.xml"))
         Assert.Equal("SAFI01", xml.SelectSingleNode("INFORMACIONAUXILIARCUSTODIA/REGULADO/CO_REGULADO").InnerText)
-        Assert.Contains("Archivo: ", Bitacora(ARCH_RESULTADOS_XML))
+        Assert.Contains("   Número de líneas de Auxiliar de Custodia presentes: 2", Bitacora(ARCH_RESULTADOS_XML))
 
         NuevoPaquete()
         Ejecutar("iIncluirArchivoAuxiliarCustodia", Archivo(".txt", LineaLocal))

@@ -67,7 +67,7 @@ Public Class CarterasFondosTests
     <Fact>
     Public Sub ValidarArchivoDelFormularioInformaElExito()
         Ventana.FechaCartera.Value = FechaCorte
-        Ventana.ArchOrigenTxt.Text = Archivo(".txt", LineaBuena)
+        Ventana.ArchOrigenTxt.Text = Archivo(".txt", LineaBuena, "", LineaBuena.Replace("1001", "1002"))
 
         Assert.Contains("La validación del archivo de Carteras ha sido exitosa.", Responder(DialogResult.OK, Sub() Llamar("iValidarArchivoCarteras")))
     End Sub
@@ -139,9 +139,16 @@ Public Class CarterasFondosTests
 
         Dim xml As New XmlDocument
         xml.Load(Path.Combine(salida, "IC_SAFI01_5_3_334_2026.xml"))
-        Assert.Equal(2, xml.SelectNodes("INFORMACIONCARTERAS/REGULADO").Count)
+        Assert.Equal("3", xml.SelectSingleNode("INFORMACIONCARTERAS/ENCABEZADO/PERIODICIDAD").InnerText)
+        Dim regulados As XmlNodeList = xml.SelectNodes("INFORMACIONCARTERAS/REGULADO")
+        Assert.Equal({"SAFI01", "FONDO01"}, regulados.Cast(Of XmlNode).Select(Function(r) r("CO_REGULADO").InnerText).ToArray())
+        Assert.Equal({"125.5", "300"}, {regulados(0)("MO_VALOR_RIESGO").InnerText, regulados(0)("MO_REQUERIMIENTO_CAPITAL").InnerText})
+        Assert.Equal("995000.5", regulados(0).SelectSingleNode("PAQUETE/LINEA_CARTERA/MO_VALOR_LIBROS").InnerText)
+        Assert.Null(regulados(0).SelectSingleNode("PAQUETE/LINEA_CARTERA/CO_CUENTA_PRODUCTO"))
         Assert.Equal(3, xml.SelectNodes("//LINEA_CARTERA").Count)
-        Assert.Contains("Número de carteras exportadas: 2", Bitacora(ARCH_RESULTADOS_XML))
+        Dim log As String = Bitacora(ARCH_RESULTADOS_XML)
+        Assert.Contains("Número de carteras exportadas: 2", log)
+        Assert.Contains("Número de operaciones de cartera presentes: 2", log)
         Assert.Equal(0, Ventana.ArbolXML.Nodes.Count)
     End Sub
 
@@ -152,31 +159,6 @@ Public Class CarterasFondosTests
             Assert.Equal(3, custodios.LstCustodios.Items.Count)
             Assert.StartsWith("INTERCLEAR", custodios.LstCustodios.Items(0))
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub ValidarArchivoAceptaUnArchivoCorrecto()
-        Dim numLineas As Short
-        Dim paquete As EntidadPaqCartera = Nothing
-
-        Assert.True(ControlCarterasFondos.ValidarArchivo(Archivo(".txt", LineaBuena, "", LineaBuena.Replace("1001", "1002")), FechaCorte, numLineas, paquete))
-
-        Assert.Equal(2, numLineas)
-        Assert.Equal(2, paquete.numCarteras)
-        Assert.Equal(995000.5D, paquete.getLineaCartera(1).moValorLibros)
-    End Sub
-
-    <Fact>
-    Public Sub ValidarArchivoRegistraCadaFaltaDeLaLinea()
-        Dim mala As String = LineaBuena.Replace("CRC", "XXX").Replace("1000000", "10a0").Replace("INTERCLEAR", "")
-
-        Assert.False(ControlCarterasFondos.ValidarArchivo(Archivo(".txt", LineaBuena, mala), FechaCorte, 0, Nothing))
-
-        Dim log As String = Bitacora(ARCH_RESULTADOS_TXT)
-        Assert.Contains(" - Línea 2: La Moneda (XXX) no es válida.", log)
-        Assert.Contains(" - Línea 2: El valor (10a0) identificado como Valor Facial no corresponde a un formato numérico válido.", log)
-        Assert.Contains(" - Línea 2: El Custodio no puede ser nulo.", log)
-        Assert.DoesNotContain("Línea 1", log)
     End Sub
 
     <Fact>
@@ -192,6 +174,8 @@ Public Class CarterasFondosTests
     <Fact>
     Public Sub ValidarArchivoAplicaLasReglasDeFormatoYCatalogo()
         Dim lineas() As String = {
+            LineaBuena,
+            LineaBuena.Replace("CRC", "XXX").Replace("1000000", "10a0").Replace("INTERCLEAR", ""),
             LineaBuena.Replace("15/11/2026", "01/12/2026").Replace("995000,5", "995000,555"),
             LineaBuena.Replace(vbTab & "1000000" & vbTab, vbTab & "1E6" & vbTab).Replace("SCR" & vbTab & "AA+", "SCR" & vbTab & "BBB"),
             LineaBuena.Replace(vbTab & "P" & vbTab & "1001", vbTab & "T" & vbTab & "1001").Replace(vbTab & "N" & vbTab, vbTab & "S" & vbTab)}
@@ -199,40 +183,15 @@ Public Class CarterasFondosTests
         Assert.False(ControlCarterasFondos.ValidarArchivo(Archivo(".txt", lineas), FechaCorte))
 
         Dim log As String = Bitacora(ARCH_RESULTADOS_TXT)
-        Assert.Contains(" - Línea 1: La Fecha de Operación (01/12/2026) no debe ser mayor que la Fecha de la Cartera (30-11-2026).", log)
-        Assert.Contains(" - Línea 1: El valor (995000,555) identificado como Costo de Adquisición no puede tener más de 2 decimales.", log)
-        Assert.Contains(" - Línea 2: El valor (1E6) identificado como Valor Facial no debe expresarse en notación científica.", log)
-        Assert.Contains(" - Línea 2: El Código de la Calificación (BBB) no corresponde a la Sociedad Calificadora especificada (SCR).", log)
-        Assert.Contains(" - Línea 3: El Indicador de Recompra (S) no corresponde al Canal de Venta (T).", log)
-    End Sub
-
-    <Fact>
-    Public Sub ProcesarArbolGeneraUnReguladoPorArchivoDelArbol()
-        Dim arbol As New TreeView
-        Dim ruta As String = Archivo(".txt", LineaBuena, LineaBuena.Replace("1001", "1002"))
-        arbol.Nodes.Add("idPadre", "Carteras")
-        With arbol.Nodes(0).Nodes.Add("idPaquete_1_SAFI01", "SAFI01 : SAFI Ejemplo S.A.").Nodes
-            .Add("idInfo1Path", "Ubicación: " & ruta)
-            .Add("idInfo1Lineas", "Cantidad de Operaciones presentes en el archivo: 2")
-            .Add("idInfo1Paq", "Paquete de información código 1 : Carteras de fondos y SAFI")
-            .Add("idInfo1VerAbs", "Valor en Riesgo: 125.5")
-            .Add("idInfo1ReqCap", "Requerimiento de Capital: 300")
-        End With
-        Dim xml As XmlDocument = Nothing
-        Dim nombre As String = ""
-
-        Assert.Equal("", ControlCarterasFondos.ProcesarArbol("/salida", arbol.Nodes, FechaCorte, xml, nombre))
-
-        Assert.Equal("/salida\IC_SAFI01_5_3_334_2026.xml", nombre)
-        Dim regulado As XmlNode = xml.SelectSingleNode("INFORMACIONCARTERAS/REGULADO")
-        Assert.Equal("3", xml.SelectSingleNode("INFORMACIONCARTERAS/ENCABEZADO/PERIODICIDAD").InnerText)
-        Assert.Equal("SAFI01", regulado("CO_REGULADO").InnerText)
-        Assert.Equal("125.5", regulado("MO_VALOR_RIESGO").InnerText)
-        Assert.Equal("300", regulado("MO_REQUERIMIENTO_CAPITAL").InnerText)
-        Assert.Equal(2, regulado.SelectNodes("PAQUETE/LINEA_CARTERA").Count)
-        Assert.Equal("995000.5", regulado.SelectSingleNode("PAQUETE/LINEA_CARTERA/MO_VALOR_LIBROS").InnerText)
-        Assert.Null(regulado.SelectSingleNode("PAQUETE/LINEA_CARTERA/CO_CUENTA_PRODUCTO"))
-        Assert.Contains("Número de operaciones de cartera presentes: 2", ControlCarterasFondos.GenerarReporteXMLCarteras(xml, nombre))
+        Assert.DoesNotContain("Línea 1", log)
+        Assert.Contains(" - Línea 2: La Moneda (XXX) no es válida.", log)
+        Assert.Contains(" - Línea 2: El valor (10a0) identificado como Valor Facial no corresponde a un formato numérico válido.", log)
+        Assert.Contains(" - Línea 2: El Custodio no puede ser nulo.", log)
+        Assert.Contains(" - Línea 3: La Fecha de Operación (01/12/2026) no debe ser mayor que la Fecha de la Cartera (30-11-2026).", log)
+        Assert.Contains(" - Línea 3: El valor (995000,555) identificado como Costo de Adquisición no puede tener más de 2 decimales.", log)
+        Assert.Contains(" - Línea 4: El valor (1E6) identificado como Valor Facial no debe expresarse en notación científica.", log)
+        Assert.Contains(" - Línea 4: El Código de la Calificación (BBB) no corresponde a la Sociedad Calificadora especificada (SCR).", log)
+        Assert.Contains(" - Línea 5: El Indicador de Recompra (S) no corresponde al Canal de Venta (T).", log)
     End Sub
 
 End Class

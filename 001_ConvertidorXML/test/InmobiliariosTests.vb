@@ -64,12 +64,13 @@ Public Class InmobiliariosTests
     <Fact>
     Public Sub ValidarInmueblesRegistraCadaFalta()
         Dim lineas() As String = {
-            Inmuebles(0).Replace("101" & vbTab & "1000000", "999" & vbTab & "1000000"),
+            Inmuebles(0).Replace("101" & vbTab & "1000000", "999" & vbTab & "1000000").Replace("0" & vbTab & "95,5", "0,125" & vbTab & "95,5"),
             Inmuebles(1).Replace("100000" & vbTab & "100", "1E5" & vbTab & "100").Replace("500000" & vbTab & "0", "5000x0" & vbTab & "0")}
 
         Assert.False(ControlCarterasInmobiliarias.ValidarArchivoInmuebles(FechaCorte, "FINM01", Archivo(".txt", lineas), 0, Nothing))
 
         Dim log As String = Bitacora(ARCH_RESULTADOS_TXT)
+        Assert.Contains(" - Línea 1: El Monto de Financiamiento no puede tener más de 2 decimales.", log)
         Assert.Contains(" - Línea 2: El valor (5000x0) identificado como Costo no corresponde a un formato numérico válido.", log)
         Assert.Contains(" - Línea 2: El Monto de Financiamiento (1E5) está expresado en Notación Científica.", log)
         Assert.DoesNotContain("(1E5) identificado como Monto de Financiamiento", log)
@@ -77,12 +78,6 @@ Public Class InmobiliariosTests
         log = Bitacora(ARCH_RESULTADOS_TXT)
         Assert.Contains(" - Línea 1: El Inmueble código 999 no pertenece al fondo FINM01 seleccionado", log)
         Assert.Contains("Falta datos del inmueble código 101 para el fondo FINM01 seleccionado", log)
-    End Sub
-
-    <Fact>
-    Public Sub ValidarInmueblesSoloAdmiteDosDecimales()
-        Assert.False(ControlCarterasInmobiliarias.ValidarArchivoInmuebles(FechaCorte, "FINM01", Archivo(".txt", Inmuebles(0).Replace("0" & vbTab & "95,5", "0,125" & vbTab & "95,5"), Inmuebles(1)), 0, Nothing))
-        Assert.Contains(" - Línea 1: El Monto de Financiamiento no puede tener más de 2 decimales.", Bitacora(ARCH_RESULTADOS_TXT))
     End Sub
 
     <Fact>
@@ -98,7 +93,10 @@ Public Class InmobiliariosTests
     End Sub
 
     <Fact>
-    Public Sub LaMorosidadSoloAdmiteInquilinosDelFondo()
+    Public Sub ValidarMorosidadRegistraCadaFalta()
+        Assert.False(ControlCarterasInmobiliarias.ValidarArchivoMorosidad(FechaCorte, "FINM01", Archivo(".txt", Moroso.Replace(vbTab & "45" & vbTab, vbTab & "4,5" & vbTab)), 0, Nothing))
+        Assert.Contains(" - Línea 1: El valor (4,5) identificado como Días de Antigüedad no corresponde a un número entero válido.", Bitacora(ARCH_RESULTADOS_TXT))
+
         Assert.False(ControlCarterasInmobiliarias.ValidarArchivoMorosidad(FechaCorte, "FINM01", Archivo(".txt", Moroso, Moroso.Replace("1001" & vbTab & "101", "2001" & vbTab & "201")), 0, Nothing))
 
         Dim log As String = Bitacora(ARCH_RESULTADOS_TXT)
@@ -123,7 +121,9 @@ Public Class InmobiliariosTests
         Dim xml As New XmlDocument
         xml.Load(Path.Combine(salida, "IM_SAFI01_5_4_3_" & Now.Year & ".xml"))
         Assert.Equal("FINM01", xml.SelectSingleNode("//REGULADO/CO_REGULADO").InnerText)
-        Assert.Contains("Archivo: ", Bitacora(ARCH_RESULTADOS_XML))
+        Dim log As String = Bitacora(ARCH_RESULTADOS_XML)
+        Assert.Contains("  Número de Inquilinos presentes: 3", log)
+        Assert.Contains("Número de archivos de Morosidad exportados: 1", log)
         Assert.Equal(0, Ventana.ArbolIM.Nodes.Count)
     End Sub
 
