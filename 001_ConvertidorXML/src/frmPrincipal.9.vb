@@ -437,7 +437,7 @@ Partial Class frmPrincipal
         End If
 
         Dim codigoDePeriocidad As Short
-        If ArbolIE.Nodes.Count >= 0 Then
+        If ArbolIE.Nodes.Count = 0 Then
             ArbolIE.Nodes.Clear()
             ' Later inclusions find this root by the key "idPadre". The period text must contain a
             ' colon, or Split(...)(1) throws.
@@ -455,6 +455,7 @@ Partial Class frmPrincipal
             ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
             ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
             ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
+            TBPrincipal.Items.Item(1).Enabled = False
         Else
             TBPrincipal.Items.Item(1).Enabled = False
             If MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then

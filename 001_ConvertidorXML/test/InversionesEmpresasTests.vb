@@ -63,11 +63,17 @@ Public Class InversionesEmpresasTests
         NuevoPaquete()
         Assert.False(Ventana.PaqueteIECombo.Enabled)
         Assert.False(Ventana.PeriodoIECombo.Enabled)
+        Assert.False(Ventana._TBPrincipal_Button2.Enabled)
+
+        Dim raiz As TreeNode = Ventana.ArbolIE.Nodes(0)
+        Assert.Equal({"¿Desea eliminar el paquete que estaba editando?"}, Responder(DialogResult.Cancel, Sub() Llamar("crearPaqueteIE")).ToArray())
+        Assert.Same(raiz, Ventana.ArbolIE.Nodes(0))
 
         Responder(DialogResult.Yes, Sub() Llamar("borrarPaqueteIE"))
 
         Assert.Equal(0, Ventana.ArbolIE.Nodes.Count)
         Assert.True(Ventana.PaqueteIECombo.Enabled)
+        Assert.True(Ventana._TBPrincipal_Button2.Enabled)
     End Sub
 
     <Fact>
