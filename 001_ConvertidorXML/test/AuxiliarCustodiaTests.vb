@@ -74,9 +74,7 @@ Public Class AuxiliarCustodiaTests
         Ejecutar("iIncluirArchivoAuxiliarCustodia", Archivo(".txt", LineaLocal, LineaInternacional))
         Dim nodo As TreeNode = Ventana.ArbolAuxiliarCustodia.Nodes.Find("idPaquete_6_SAFI01", True)(0)
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 2", nodo.Nodes(1).Text)
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoAuxiliarCustodia"))
 

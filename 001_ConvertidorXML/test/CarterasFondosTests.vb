@@ -131,9 +131,7 @@ Public Class CarterasFondosTests
         NuevoPaquete()
         Incluir(0, Archivo(".txt", LineaBuena), "125.5", "300")
         Incluir(1, Archivo(".txt", LineaBuena, LineaBuena), "80", "")
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivo"))
 

@@ -70,9 +70,7 @@ Public Class DocumentosTests
         NuevoPaquete()
         Dim documento As String = Archivo(".pdf", "%PDF-1.4 informe")
         Incluir(documento)
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoDoc"))
 
@@ -90,9 +88,7 @@ Public Class DocumentosTests
         Dim cambiado As String = Archivo(".pdf", "%PDF-1.4 informe")
         Incluir(cambiado)
         File.WriteAllBytes(cambiado, New Byte() {})
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoDoc"))
         Assert.Contains("No se permite incluir documentos con longitud de cero bytes.", Bitacora(ARCH_RESULTADOS_XML))
 

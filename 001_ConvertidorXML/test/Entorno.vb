@@ -70,6 +70,16 @@ Friend Module Entorno
         Return textos
     End Function
 
+    ''' <summary>
+    ''' A new empty folder, chosen as the exports' destination folder.
+    ''' </summary>
+    Public Function Destino() As String
+        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(salida)
+        Ventana.DirDestinoTxt.Text = salida
+        Return salida
+    End Function
+
     Public Function Archivo(ByVal extension As String, ByVal ParamArray lineas() As String) As String
         Dim ruta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & extension)
         File.WriteAllLines(ruta, lineas)

@@ -112,9 +112,7 @@ Public Class InmobiliariosTests
         Ejecutar("iIncluirArchivoMOROSIDAD", Archivo(".txt", Moroso))
         Dim paquete As TreeNode = Ventana.ArbolIM.Nodes.Find("idPaqueteFINM01", True)(0)
         Assert.Equal({"idInfoFINM01Paq", "idInfoFINM01Inmuebles", "idInfoFINM01Inquilinos", "idInfoFINM01Morosidad"}, paquete.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray())
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoInmobiliario"))
 
@@ -156,9 +154,7 @@ Public Class InmobiliariosTests
                                                  "202" & vbTab & "300000" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "300000" & vbTab & "0" & vbTab & "0"))
         Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", "2001" & vbTab & "201" & vbTab & "4000" & vbTab & "500" & vbTab))
         Assert.Equal(3, Ventana.ArbolIM.Nodes.Find("idPaqueteFINM02", True)(0).Nodes.Count)
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoInmobiliario"))
 

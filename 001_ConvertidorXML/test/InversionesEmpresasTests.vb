@@ -115,9 +115,7 @@ Public Class InversionesEmpresasTests
         NuevoPaquete()
         Ejecutar("incluirArchivoIE", 0, Archivo(".txt", Lineas), "250")
         Ejecutar("incluirArchivoIEVacio", 1, "")
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Assert.DoesNotContain(Responder(DialogResult.Yes, Sub() Llamar("procesarArchivoIE")), Function(m) m.StartsWith("Ha ocurrido el error"))
 
@@ -160,9 +158,7 @@ Public Class InversionesEmpresasTests
         Ejecutar("incluirArchivoIE", 0, libroSAFI, "250")
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 2", Ventana.ArbolIE.Nodes.Find("idPaquete_7_EMP01", True)(0).Nodes(1).Text)
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 1", Ventana.ArbolIE.Nodes.Find("idPaquete_7_SAFI01", True)(0).Nodes(1).Text)
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("procesarArchivoIE"))
 

@@ -117,9 +117,7 @@ Public Class OperacionesInternacionalesTests
         Ventana.ROII_chk_usar_excel.Checked = True
         Assert.Empty(Incluir(libro))
         Ventana.ROII_chk_usar_excel.Checked = False
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Boton("ROII_generarXML_Click")
 

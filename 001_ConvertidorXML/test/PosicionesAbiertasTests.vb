@@ -93,9 +93,7 @@ Public Class PosicionesAbiertasTests
         Ejecutar("iIncluirArchivoPA", 0, Archivo(".txt", LineaBuena, LineaBuena.Replace("123", "124")))
         Ejecutar("iIndicarCeroOperaciones", 1, "")
         Assert.Equal("No hay información de Posiciones Abiertas que reportar.", Ventana.ArbolPA.Nodes.Find("idPaquete_5_FONDO01", True)(0).Nodes(1).Text)
-        Dim salida As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(salida)
-        Ventana.DirDestinoTxt.Text = salida
+        Dim salida As String = Destino()
 
         Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoPA"))
 
