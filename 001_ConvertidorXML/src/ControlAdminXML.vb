@@ -219,11 +219,10 @@ Module ControlAdminXML
             For Each paquete As XmlNode In xmlTarget.ChildNodes
                 If Trim(paquete.ChildNodes(3).InnerText) = "OI" Then
                     For Each periodo As XmlNode In paquete.ChildNodes(4).ChildNodes
-                        ' SortedList.Add raises ArgumentException for a date already present,
-                        ' including one repeated across different OI packages, and that aborts
-                        ' LeerParamsPersonalizados. The date is parsed with the current culture,
-                        ' and the period text is converted implicitly to Short.
-                        result.Add(Convert.ToDateTime(periodo.ChildNodes(0).InnerText), periodo.ChildNodes(1).InnerText)
+                        ' A date repeated across different OI packages keeps the last package's
+                        ' period. The date is parsed with the current culture, and the period
+                        ' text is converted implicitly to Short.
+                        result(Convert.ToDateTime(periodo.ChildNodes(0).InnerText)) = periodo.ChildNodes(1).InnerText
                     Next
                 End If
             Next
@@ -356,17 +355,19 @@ Module ControlAdminXML
         Dim reader As XmlTextReader
         Dim xmlDoc As XmlDocument
         ' The outer Try turns a failure to read the schema into False, and the inner one does the
-        ' same for a failure to load the document. True only when Load finishes.
+        ' same for a failure to load or validate the document. True only when Validate finishes.
         Try
 1:          reader = New XmlTextReader(strSchema)
 2:          schemas = New XmlSchemaSet
 5:          schemas.Add("", reader)
+            reader.Close()
 6:          xmlDoc = New XmlDocument
             Try
 7:              With xmlDoc
 8:                  .Schemas = schemas
 9:
 10:                 .Load(strArchivoXML)
+                    .Validate(Nothing)
                 End With
 14:             isValid = True
             Catch ex As Exception
@@ -437,15 +438,17 @@ Module ControlAdminXML
 
 
 5:      schemas.Add("", readerXML)
+        readerXML.Close()
 
 6:      xmlDoc = New XmlDocument
         Try
             With xmlDoc
 8:              .Schemas = schemas 'Asignar el esquema al documento
 10:             .Load(strArchivoXML)
+                .Validate(Nothing)
             End With
-            ' An empty string means Load finished, and only XmlSchemaValidationException becomes a
-            ' message. Any other exception, such as malformed XML or an unreadable schema, reaches
+            ' An empty string means the document loaded and validated, and only
+            ' XmlSchemaValidationException becomes a message. Any other exception, such as malformed XML or an unreadable schema, reaches
             ' the caller. ActualizarConfiguracion shows it through Err.Description.
             VerificarContraEsquema = ""
 

@@ -147,8 +147,8 @@ Module ControlAuxiliarCustodia
 
     ''' <summary>
     ''' Builds the whole report in a new document, one REGULADO per package node. Returns the
-    ''' rejection text of the last file validated, or an empty string when that file passed or no
-    ''' file was validated.
+    ''' rejection text of every file that failed, or an empty string when all passed or no file
+    ''' was validated.
     ''' </summary>
     Public Function ProcesarArbolPAs(ByRef nodos As TreeNodeCollection, ByRef AuxiliarCustodiasXML As Xml.XmlDocument, ByRef CoPeriodicidad As Short, ByRef fechaReporte As Date, ByRef ProgressBar As ProgressBar) As String
         Static NodoEncabezado As Xml.XmlNode
@@ -223,7 +223,8 @@ Module ControlAuxiliarCustodia
                         ' procesar el paquete antes del fin del documento
                         Try
                             'revisa si el archivo TXT es válido para agregarlo al XML
-                            Dim validacion As Boolean = ValidarAuxiliarCustodia(origen, fechaReporte, Result, numLineas, AsientoCarteraPaquete, ProgressBar)
+                            Dim descArchivo As String = ""
+                            Dim validacion As Boolean = ValidarAuxiliarCustodia(origen, fechaReporte, descArchivo, numLineas, AsientoCarteraPaquete, ProgressBar)
 
                             If validacion = True Then
                                 rolRegulado = Split(Mid$(nodos(indice).Nodes(indice2).Name, Len("idPaquete") + 1), "_", -1)(2)
@@ -240,11 +241,12 @@ Module ControlAuxiliarCustodia
                                 NodoAuxiliarCustodiaXML.AppendChild(NodoRegulado)
                             Else
                                 'si el archivo no es válido se agrega el rechazo a la bitacora del XML
-                                Result = Result & _
+                                descArchivo = descArchivo & _
                                             Chr(13) & Chr(10) & "-----------------------------------------------------------------------------" & Chr(13) & Chr(10) & _
                                             " Errores en el archivo de Operaciones Abiertas " & origen & _
                                             Chr(13) & Chr(10)
-                                Call ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", Result)
+                                Result = Result & descArchivo
+                                Call ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", descArchivo)
                             End If
                         Catch ex As Exception
                             ' An exception while validating one file is shown and the loop goes on
@@ -271,11 +273,12 @@ Module ControlAuxiliarCustodia
         ' nodos is declared As Object, so Count is resolved at run time.
         If nodos.count > 0 Then
             Try
-                ' If ProcesarArbolPAs fails, the message is shown and the name and finalXML below
-                ' are still set, using whatever document it had built.
+                ' If ProcesarArbolPAs fails, the message is shown and returned, so the caller
+                ' saves nothing; the name and finalXML below are still set.
                 result = ProcesarArbolPAs(nodos, AuxiliarCustodiasXML, CoPeriodicidad, feReporte, ProgressBar)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+                result = ex.Message
             End Try
 
             ' dirDestino is ByRef, so the trailing backslash added here is also seen by the
@@ -528,14 +531,15 @@ Module ControlAuxiliarCustodia
                     Else
                         Dim contenido As String
                         Dim valid As CntrlValidacionesAClocal
+                        Dim fs As IO.FileStream = Nothing
                         Try
-                            Dim fs As IO.FileStream = New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                            fs = New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
                             Dim f As IO.StreamReader = New IO.StreamReader(fs, System.Text.Encoding.Default, True)
 
                             ' The whole text is read once through a second stream only to size the
                             ' progress bar; the line-by-line pass uses f.
                             Dim fs1 As IO.FileStream = New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-                            Dim f1 As IO.StreamReader = New IO.StreamReader(fs1)
+                            Dim f1 As IO.StreamReader = New IO.StreamReader(fs1, System.Text.Encoding.Default, True)
                             contenido = f1.ReadToEnd
 
                             f1.Close()
@@ -616,6 +620,8 @@ Module ControlAuxiliarCustodia
                             ' exception are lost. ProcesarArbolPAs shows it and moves on to the
                             ' next file.
                             Throw New IO.IOException(ex.Message)
+                        Finally
+                            If fs IsNot Nothing Then fs.Close()
                         End Try
                     End If
                 Else
@@ -642,11 +648,10 @@ Module ControlAuxiliarCustodia
 
     ''' <summary>
     ''' Each error is followed by a blank line, and the result starts with a line break. With
-    ''' Nothing or an empty list, msgError stays Nothing and ToString raises NullReferenceException,
-    ''' so callers must pass at least one error.
+    ''' Nothing or an empty list the result is empty.
     ''' </summary>
     Public Function ConvertirErroresAString(ByVal pErrores As List(Of ValidacionesAC.ErrorValidacion)) As String
-        Dim msgError As Text.StringBuilder = Nothing
+        Dim msgError As New Text.StringBuilder
         If Not pErrores Is Nothing Then
             If pErrores.Count > 0 Then
                 msgError = New Text.StringBuilder(Chr(13) & Chr(10))
@@ -818,6 +823,7 @@ Module ControlAuxiliarCustodia
 
                             ' Inicializar la barra de progreso
                             Call InicializarBarraProgreso(pBarraProgreso, oArchTemp.Length)
+                            f.Close()
 
                         Catch ex As IO.IOException
                             Throw New IO.IOException(ex.Message)

@@ -1385,16 +1385,16 @@ noHas:
     End Function
 
     ''' <summary>
-    ''' Returns an empty string when CLng accepts valor, otherwise a formatted message for line
-    ''' numLinea. Text with a fraction passes because CLng rounds it; values outside the Long range
-    ''' fail.
+    ''' Returns an empty string when CInt accepts valor, otherwise a formatted message for line
+    ''' numLinea. Text with a fraction passes because CInt rounds it; values outside the Integer
+    ''' range of the codes it checks fail.
     ''' </summary>
     Function ValidarLong(ByVal valor As String,
                          ByVal numLinea As Long,
                          ByRef Desc As String) As String
         On Error GoTo noValido
-        Dim x As Long
-        x = CLng(valor)
+        Dim x As Integer
+        x = CInt(valor)
 
         Return ""
 noValido:
@@ -1595,6 +1595,10 @@ noValido:
                                     ElseIf resInquilinos = False Then
                                         mensajeValidacion &= vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf
                                         mensajeValidacion &= " Errores de validación de Información de Inquilinos para " & codPaquete & " en " & archInquilinos & vbCrLf
+                                        ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", mensajeValidacion)
+                                    ElseIf resMorosidad = False Then
+                                        mensajeValidacion &= vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf
+                                        mensajeValidacion &= " Errores de validación de Información de Morosidad para " & codPaquete & " en " & archMorosidad & vbCrLf
                                         ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", mensajeValidacion)
                                     End If
                                 ElseIf Dir(archInmuebles, FileAttribute.Normal) = "" And Dir(archInquilinos, FileAttribute.Normal) = "" Then

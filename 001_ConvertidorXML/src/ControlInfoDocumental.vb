@@ -132,8 +132,8 @@ Module ControlInfoDocumental
 
 
         Static nombArchivo As String
-        ' ValidarDocumento replaces this text on each rejection, so the return value holds only
-        ' the latest failure; each export starts with none.
+        ' Each rejection is added here, so the return value holds every failure of this
+        ' export; each export starts with none.
         Dim regErrs As String = ""
 
         'Para el xml
@@ -162,7 +162,8 @@ Module ControlInfoDocumental
                 ' Drops the 11-character "Ubicación: " prefix to leave the file path.
                 nombArchivo = Mid(nodos(0).Nodes(n).Nodes(0).Text, Len("Ubicación: ") + 1)
                 'Se verifica el tamaño del archivo
-                If (ValidarDocumento(nombArchivo, regErrs)) Then
+                Dim errDoc As String = ""
+                If (ValidarDocumento(nombArchivo, errDoc)) Then
 
                     ' construyo el contenido a exportar
                     VarRegulado = Split(Mid(nodos(0).Nodes(n).Name, Len("idPaquete") + 1), "_")(2)
@@ -183,8 +184,9 @@ Module ControlInfoDocumental
                     informacionDocumentalXML.AppendChild(reguXML)
 
                 Else
-                    regErrs += vbNewLine + "-----------------------------------------------------------------------------" + vbNewLine + " Errores en el documento " + nombArchivo + vbNewLine
-                    AdjuntarTextoBitacora("\ConvertidorXML.log", regErrs)
+                    errDoc += vbNewLine + "-----------------------------------------------------------------------------" + vbNewLine + " Errores en el documento " + nombArchivo + vbNewLine
+                    regErrs += errDoc
+                    AdjuntarTextoBitacora("\ConvertidorXML.log", errDoc)
                 End If
             End If
         Next

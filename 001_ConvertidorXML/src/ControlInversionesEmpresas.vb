@@ -423,7 +423,7 @@ Module ControlInversionesEmpresas
                         ' skips the loop and is accepted.
                         If fechaCorte >= FechaVencOK Then
                             Dim fechavalida As Boolean = True
-                            Dim fechaAux As Date = Convert.ToDateTime(inversion.feVencimiento)
+                            Dim fechaAux As Date = FechaVencOK
                             While fechaCorte > fechaAux
                                 ' Weekday counts from Sunday by default, so Sunday is 1 and
                                 ' Saturday is 7.
@@ -433,7 +433,7 @@ Module ControlInversionesEmpresas
                                 fechaAux = DateAdd(DateInterval.Day, 1, fechaAux)
                             End While
                             If Not fechavalida Then 'fecha de vencimiento es menor a la de corte
-                                mensajes = mensajes & " - Línea " & numLinea & ": " & "La Fecha de Vencimiento (" & Convert.ToDateTime(inversion.feVencimiento.Trim()).ToString("dd-MM-yyyy") & ") debe ser mayor a la Fecha de Corte (" & fechaCorte.ToString("dd-MM-yyyy") & ")." & vbCrLf & vbCrLf
+                                mensajes = mensajes & " - Línea " & numLinea & ": " & "La Fecha de Vencimiento (" & FechaVencOK.ToString("dd-MM-yyyy") & ") debe ser mayor a la Fecha de Corte (" & fechaCorte.ToString("dd-MM-yyyy") & ")." & vbCrLf & vbCrLf
                             End If
                         End If
                     Else
@@ -906,8 +906,8 @@ Module ControlInversionesEmpresas
             If Not linea.IsMoValorInversionNull Then
                 ne = paqXml.CreateNode(XmlNodeType.Text, "MO_VALOR_INVERSION", "")
                 ne.InnerText = linea.moValorInversion
-                ' The amount keeps its source text with only commas turned into dots, so "1500,25"
-                ' is written as "1500.25".
+                ' The Decimal is written without group separators in the current culture, and a
+                ' decimal comma is turned into a dot, so 1500,25 is written as "1500.25".
                 ne.InnerText = ne.InnerText.Replace(",", ".")
                 ne2 = paqXml.CreateNode(XmlNodeType.Element, "MO_VALOR_INVERSION", "")
                 ne2.AppendChild(ne)
@@ -1023,9 +1023,10 @@ Module ControlInversionesEmpresas
 
                     finalNode.AppendChild(inversionXML.ImportNode(nodoRegulado, True))
                 Else
-                    detalle = detalle & vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf _
+                    Dim errPaq As String = vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf _
                     & " Errores en operaciones de " & CStr(rutaArchIE) & vbCrLf
-                    ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", detalle)
+                    detalle = detalle & errPaq
+                    ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", errPaq)
 
 
                 End If
@@ -1091,7 +1092,9 @@ Module ControlInversionesEmpresas
         Return New FileStream(rutaArchivo, FileMode.Open, FileAccess.Read, FileShare.Read)
     End Function
     Public Sub ProcesarArchivoExcel(rutaArchivo As String)
-        Dim paquete As New ExcelPackage(ObtenerStreamDesdeArchivo(rutaArchivo))
+        Dim archivo As IO.Stream = ObtenerStreamDesdeArchivo(rutaArchivo)
+        Dim paquete As New ExcelPackage(archivo)
+        archivo.Close()
         Dim nombreArchivoLog As String = rutaArchivo
         Dim libro As ExcelWorkbook = paquete.Workbook
         ' Only the first worksheet is read. Dimension covers the used range, and rows and columns
@@ -1126,5 +1129,6 @@ Module ControlInversionesEmpresas
         ' The writer is flushed but left open, because closing it would also close s. s is left
         ' positioned at its end, and validarArchivoIE rewinds it before reading.
         escritor.Flush()
+        paquete.Dispose()
     End Sub
 End Module

@@ -4,12 +4,12 @@ Friend Module ControlParseInversiones
 	''' <summary>
 	''' indice is 1-based and is advanced past the tab, CR or LF that ends the token, so the next
 	''' call starts on the following field. Two adjacent tabs give an empty token. Returns empty
-	''' once indice reaches the string length.
+	''' once indice passes the string length.
 	''' </summary>
 	Public Function getNextTokenIE(ByRef tira As String, ByRef indice As Integer) As String
 		Dim res As String = ""
 
-		If indice < tira.Length Then
+		If indice <= tira.Length Then
 			While carPos(tira, indice) <> vbTab And carPos(tira, indice) <> Chr(13) And carPos(tira, indice) <> Chr(10) And indice <= Len(tira)
 				res = res & carPos(tira, indice)
 				indice = indice + 1
@@ -155,6 +155,7 @@ Friend Module ControlParseInversiones
 			nmEmisor = fields(2)
 			Console.WriteLine(String.Format("{0} - {1} - {2}", coTipoTitulo, coISIN, nmEmisor))
 		End While
+		reader.Close()
 
 	End Sub
 End Module

@@ -226,10 +226,10 @@ Module ControlPosicionesAbiertas
                         ' checked.
                         archivoTXT = Mid(nodos(i).Nodes(j).Nodes(0).NextNode.NextNode.Text, Len("Ubicación: ") + 1)
 
-                        ' ValidarPA replaces PaquetePA with a new package. Because
-                        ' strReturnMessage is passed ByRef as descripcion, its current text is
-                        ' replaced by this file's messages rather than added to.
-                        If ValidarPA(archivoTXT, fechaReporte, strReturnMessage, NumLineas, PaquetePA) Then
+                        ' ValidarPA replaces PaquetePA with a new package and gives this file's
+                        ' messages in descArchivo; a rejected file's are added to strReturnMessage.
+                        Dim descArchivo As String = ""
+                        If ValidarPA(archivoTXT, fechaReporte, descArchivo, NumLineas, PaquetePA) Then
 
                             varParticipanteProcesado = Split(Mid(nodos(i).Nodes(j).Name, Len("idPaquete") + 1), "_")(2)
 
@@ -244,11 +244,12 @@ Module ControlPosicionesAbiertas
                         Else
 
                             ' A file that fails validation adds no REGULADO node, so that
-                            ' participant is absent from the report. The whole accumulated message
-                            ' is appended to the log.
-                            strReturnMessage = strReturnMessage & vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf & " Errores en el archivo de Operaciones Abiertas " & archivoTXT & vbCrLf
+                            ' participant is absent from the report. This file's message is
+                            ' appended to the log.
+                            descArchivo = descArchivo & vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf & " Errores en el archivo de Operaciones Abiertas " & archivoTXT & vbCrLf
+                            strReturnMessage = strReturnMessage & descArchivo
 
-                            ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", strReturnMessage)
+                            ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", descArchivo)
 
                         End If
 
@@ -624,12 +625,11 @@ Module ControlPosicionesAbiertas
                         'Abrir el archivo
 
 
-                        LineasArchivo = New StreamReader(ruta)
+                        LineasArchivo = New StreamReader(ruta, System.Text.Encoding.Default, True)
 
-                        ' A StreamReader given no encoding reads UTF-8 unless a byte order mark
-                        ' says otherwise. Bytes that are not valid UTF-8 become replacement
-                        ' characters, and the length limits in ValidarDatos count decoded
-                        ' characters.
+                        ' The file is read in the machine's ANSI code page unless a byte order
+                        ' mark says otherwise, as the output is ISO-8859-1, and the length limits
+                        ' in ValidarDatos count decoded characters.
                         While Not LineasArchivo.EndOfStream
 
                             linea = LineasArchivo.ReadLine()

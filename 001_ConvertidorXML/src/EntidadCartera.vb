@@ -211,9 +211,9 @@ Class EntidadCartera
                             'Si el código de la calificadora es válido valida el de la calificación.
                             j = 0
                             Do While Not valoresCalif(j) Is Nothing And calificacionEncontrada = False
-                                ' The agency code is compared case-sensitively here; ratings are
+                                ' The agency code is compared ignoring case, as above; ratings are
                                 ' compared after EliminarEspacios on both sides.
-                                If coCalificadoraRiesgo = valoresCalif(j).CoCalificadora And EliminarEspacios(coCalificacion) = EliminarEspacios(valoresCalif(j).CoCalificacion) Then
+                                If UCase(coCalificadoraRiesgo) = UCase(valoresCalif(j).CoCalificadora) And EliminarEspacios(coCalificacion) = EliminarEspacios(valoresCalif(j).CoCalificacion) Then
                                     calificacionEncontrada = True
                                 End If
 
@@ -290,7 +290,7 @@ Class EntidadCartera
     Public Function validaPeriodicidad(ByRef valores() As clsPeriodicidad) As Boolean
         Dim i As Short
         Dim encontrado = False
-        If CStr(coPeriodicidad) <> "" Then
+        If Not IsCoPeriodicidadNull Then
             Do While Not valores(i) Is Nothing And encontrado = False
                 If UCase(coPeriodicidad) = UCase(valores(i).CoPeriodicidad) Then
                     encontrado = True
@@ -311,7 +311,7 @@ Class EntidadCartera
     Public Function validaBaseCalculo(ByRef valores() As clsBaseCalculo) As Boolean
         Dim i As Short
         Dim encontrado = False
-        If CStr(nuDiasBaseCalculo) <> "" Then
+        If Not IsNuDiasBaseCalculoNull Then
             Do While Not valores(i) Is Nothing And encontrado = False
                 If nuDiasBaseCalculo = valores(i).CoBaseCalculo Then
                     encontrado = True

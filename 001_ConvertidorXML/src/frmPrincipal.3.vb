@@ -59,9 +59,15 @@ Partial Class frmPrincipal
 
     Private Function CheckFor45PlusVersion(ByVal releaseKey As Integer) As String
         ' Thresholds are tested from highest to lowest, so the first match is the newest version
-        ' reached. For example, 461808 fails 528040 but passes 394802, giving "4.6.2".
+        ' reached. For example, 461808 fails 528040 but passes 461808, giving "4.7.2".
         If (releaseKey >= 528040) Then
             Return "4.8 o superior"
+        ElseIf (releaseKey >= 461808) Then
+            Return "4.7.2"
+        ElseIf (releaseKey >= 461308) Then
+            Return "4.7.1"
+        ElseIf (releaseKey >= 460798) Then
+            Return "4.7"
         ElseIf (releaseKey >= 394802) Then
             Return "4.6.2"
         ElseIf (releaseKey >= 394254) Then

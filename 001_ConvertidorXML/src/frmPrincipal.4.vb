@@ -172,8 +172,8 @@ Partial Friend Class frmPrincipal
     End Sub
 
     ''' <summary>
-    ''' Any runtime error jumps to the label at the end, and the sub returns with no message. Nodes
-    ''' added before the error stay in the tree.
+    ''' Any runtime error jumps to the label at the end, which shows it. Nodes added before the
+    ''' error stay in the tree.
     ''' </summary>
     Private Sub iIncluirArchivo()
         On Error GoTo Err_iIncluirArchivo
@@ -291,6 +291,7 @@ Partial Friend Class frmPrincipal
         Exit Sub
 
 Err_iIncluirArchivo:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Atención")
     End Sub
 
     ''' <summary>

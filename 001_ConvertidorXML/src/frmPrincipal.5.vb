@@ -556,9 +556,9 @@ exceptionArchivoConExistente:
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inquilinos
         If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(soperacion, vArchOrigenTxtNuevo, codInFromImuXML, resEntInquilinos) Then
             'Si es el primer archivo que se agrega, tomar el id de periodicidad para el paquete de carteras que se está creando
-            If ArbolIM.Nodes.Item(0).Nodes.Count = 1 Then
-                ' Periodicity is read from the package selected in the combo, as in the other
-                ' routines.
+            If ArbolIM.Nodes.Item(0).Nodes.Count = 0 Then
+                ' The root has no package yet. Periodicity is read from the package selected in
+                ' the combo, as in the other routines.
                 intIdPaquete = Split(PaqueteIMCmbo.Text, ":")(0)
                 'se obtiene la periodicidad (PERMANENTE) del paquete que se quiere ingresar
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)

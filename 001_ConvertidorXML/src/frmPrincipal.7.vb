@@ -313,7 +313,6 @@ Partial Class frmPrincipal
 
         'Se selecciono la opcion de incluir archivo así que se solicita el archivo o carpeta a incluir
         'validando a su vez que dicho archivo o carpeta existe
-        On Error GoTo InsertaNodo
 
         Dim codigo As String 'Almacena el codigo del regulado
         Dim paq As Short
@@ -367,10 +366,11 @@ Partial Class frmPrincipal
 
                 If ContinuarCargandoNodo Then
                     If RolEntregaPaquete(rol, paq) Then
-                        ' The node is added only through the error handler: when no child has this
-                        ' key, Nodes(key) returns Nothing and reading Index raises an error. That
-                        ' error jumps to InsertaNodo. A key that already exists leaves Index >= 0,
-                        ' so the warning is shown and nothing is added.
+                        ' The node is added only through the error handler, set only here: when no
+                        ' child has this key, Nodes(key) returns Nothing and reading Index raises
+                        ' an error. That error jumps to InsertaNodo. A key that already exists
+                        ' leaves Index >= 0, so the warning is shown and nothing is added.
+                        On Error GoTo InsertaNodo
                         If ArbolDocs.Nodes(0).Nodes("idPaquete_" & CStr(paq) & "_" & codigo).Index >= 0 Then
                             MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                         End If
@@ -400,8 +400,8 @@ Partial Class frmPrincipal
         'Sino, inserto el tipo de nodo correspondiente
 InsertaNodo:
 
-        ' Reached only through On Error from the block above, since Exit Sub keeps the normal path
-        ' out. Keys follow idPaquete_<paq>_<codigo>, for example package 7 and code "123" give
+        ' Reached only through On Error from the duplicate check above, since Exit Sub keeps the
+        ' normal path out. Keys follow idPaquete_<paq>_<codigo>, for example package 7 and code "123" give
         ' "idPaquete_7_123". That key lets the duplicate check find the entry again.
         ArbolDocs.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & CStr(paq) & "_" & codigo, ReguladoDocCmbo.Text, 1, 2)
         ' numHijosDoc goes into the child keys and is bumped after each insert. This keeps the

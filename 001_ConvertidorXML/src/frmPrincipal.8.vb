@@ -202,11 +202,10 @@ Partial Friend Class frmPrincipal
 
     ''' <summary>
     ''' Adds one open-position file to the project. The node-adding code sits in the error handler
-    ''' below. Any runtime error after this line jumps there.
+    ''' below, which only the duplicate check sets.
     ''' </summary>
     Private Sub iIncluirArchivoPA()
 
-        On Error GoTo errConstruirSintaxisQuery
         Dim idCodPaquete As Short
         Dim CodAgenteCustodio As String
         Dim idCodRolParticipante As Short
@@ -253,6 +252,7 @@ Partial Friend Class frmPrincipal
                         ' raises an error. That error sends control to the handler, which adds the
                         ' node. Key example: package 12 and custodian "045" give
                         ' "idPaquete_12_045".
+                        On Error GoTo errConstruirSintaxisQuery
                         If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                             MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                             Exit Sub
@@ -377,6 +377,8 @@ errConstruirSintaxisQuery:
                             ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
                         End If
 
+                    Else
+                        MsgBox("No ha incluido ningún archivo al proyecto.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Resultado")
                     End If
                 Else
                     MsgBox("No ha incluido ningún archivo al proyecto.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Resultado")
@@ -435,7 +437,6 @@ errConstruirSintaxisQuery:
     ''' </summary>
     Private Sub iIndicarCeroOperaciones()
 
-        On Error GoTo errConstruirSintaxisQuery
         Dim idCodPaquete As Short
         Dim CodAgenteCustodio As String
         Dim idCodRolParticipante As Short
@@ -464,6 +465,7 @@ errConstruirSintaxisQuery:
                 If ControlAdminXML.RolEntregaPaquete(idCodRolParticipante, idCodPaquete) Then
                     ' As in iIncluirArchivoPA, a missing key makes this line raise the error that
                     ' leads to the handler adding the node.
+                    On Error GoTo errConstruirSintaxisQuery
                     If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                         MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                         Exit Sub
@@ -605,8 +607,9 @@ CloseEdit1:
 
     Private Sub BuscarTxtBtnNEW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BuscarTxtBtnNEW.Click
 
-        AbrirCartDlgOpen.ShowDialog()
-        ArchOrigenTxt.Text = AbrirCartDlgOpen.FileName
+        If (AbrirCartDlgOpen.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            ArchOrigenTxt.Text = AbrirCartDlgOpen.FileName
+        End If
 
     End Sub
 

@@ -31,8 +31,7 @@ Partial Class frmPrincipal
             End If
 
             If (System.IO.Directory.Exists(DirDestinoTxt.Text)) Then
-                ' A package root without files does nothing and shows no message. The dialog only
-                ' appears when the tree has no root at all.
+                ' A tree without a root, or a root without files, shows the dialog.
                 If ArbolAuxiliarCustodia.Nodes.Count > 0 Then
                     If ArbolAuxiliarCustodia.Nodes(0).Nodes.Count > 0 Then
 
@@ -75,11 +74,11 @@ Partial Class frmPrincipal
                                                                              MessageBoxButtons.OK,
                                                                              MessageBoxIcon.Error)
                                         LoadingACFileHide()
+                                        Exit Sub
                                     End Try
 
-                                    ' These steps run after the inner handler, so a failed
-                                    ' overwrite is only reported. The log is still written and the
-                                    ' package still cleared.
+                                    ' A failed overwrite ends above and keeps the package; after a
+                                    ' save the log is written and the package cleared.
                                     ControlBitacora.CrearBitacoraXMLAuxiliarCustodia("\ConvertidorXML.log",
                                                                                       archivoeXML)
                                     ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log",
@@ -109,6 +108,8 @@ Partial Class frmPrincipal
                         Else
                             ControlBitacora.MostrarBitacora("\ConvertidorXML.log")
                         End If
+                    Else
+                        MsgBox("No ha incluido ningún archivo de Auxiliar de Custodia al proyecto.", MsgBoxStyle.Exclamation, "Resultado")
                     End If
                 Else
                     MsgBox("No ha incluido ningún archivo de Auxiliar de Custodia al proyecto.", MsgBoxStyle.Exclamation, "Resultado")

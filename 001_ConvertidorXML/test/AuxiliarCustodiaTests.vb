@@ -47,6 +47,7 @@ Public Class AuxiliarCustodiaTests
     Public Sub ValidarInformaElExito()
         NuevoPaquete()
         Assert.Contains("La validación del archivo de Auxiliar de Custodia ha sido exitosa.", Ejecutar("iValidarArchivoAuxiliarCustodia", Archivo(".txt", LineaLocal, LineaInternacional)))
+        Assert.Contains("La validación del archivo de Auxiliar de Custodia ha sido exitosa.", Ejecutar("iValidarArchivoAuxiliarCustodia", Archivo(".txt", LineaLocal.Replace("Gobierno de Costa Rica", "Compañía Eléctrica Nacional"))))
     End Sub
 
     <Fact>
@@ -90,6 +91,23 @@ Public Class AuxiliarCustodiaTests
         Assert.Equal(0, Ventana.ArbolAuxiliarCustodia.Nodes(0).Nodes.Count)
         Assert.Equal("idPadre", Ventana.ArbolAuxiliarCustodia.SelectedNode.Name)
         Assert.Empty(Responder(DialogResult.Yes, Sub() Llamar("iExcluirArchivoAuxiliarCustodia")))
+    End Sub
+
+    <Fact>
+    Public Sub UnaSobrescrituraFallidaConservaElPaquete()
+        NuevoPaquete()
+        Ejecutar("iIncluirArchivoAuxiliarCustodia", Archivo(".txt", LineaLocal))
+        Dim destinoXml As String = Path.Combine(Destino(), "AC_SAFI01_5_3_334_2026.xml")
+        File.WriteAllText(destinoXml, "")
+        Dim mensajes As List(Of String)
+
+        Using bloqueo As New FileStream(destinoXml, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            mensajes = Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoAuxiliarCustodia"))
+        End Using
+
+        Assert.Contains("El archivo está siendo utilizando por otra aplicación", mensajes)
+        Assert.Equal(1, Ventana.ArbolAuxiliarCustodia.Nodes(0).Nodes.Count)
+        Assert.Equal(0, New FileInfo(destinoXml).Length)
     End Sub
 
 End Class

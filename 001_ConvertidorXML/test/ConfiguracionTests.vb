@@ -56,6 +56,42 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
+    Public Sub UnArchivoQueNoCumpleElEsquemaNoSeInstala()
+        Dim desc As String = ""
+        Dim resultado As Boolean = True
+
+        Responder(DialogResult.OK, Sub() resultado = Instalar(Archivo(".config", "<CONFIGURACION><REGULADOS /></CONFIGURACION>"), desc))
+
+        Assert.False(resultado)
+        Assert.StartsWith("El archivo especificado no es un archivo válido de configuración.", desc)
+        Assert.Equal(File.ReadAllText(stubConfig), File.ReadAllText(Carpeta & RUTA_REGULADOS))
+    End Sub
+
+    <Fact>
+    Public Sub DosPaquetesOIConLasMismasFechasDeCorteSeInstalan()
+        Dim texto As String = File.ReadAllText(stubConfig)
+        Dim inicio As Integer = texto.IndexOf("<PAQUETE><CO_PAQUETE>8<")
+        Dim oi As String = texto.Substring(inicio, texto.IndexOf("</PAQUETE>", inicio) + Len("</PAQUETE>") - inicio)
+        Dim desc As String = ""
+        Dim resultado As Boolean = False
+
+        Responder(DialogResult.OK, Sub() resultado = Instalar(Archivo(".config", texto.Replace(oi, oi & oi.Replace("<CO_PAQUETE>8<", "<CO_PAQUETE>9<"))), desc))
+
+        Assert.True(resultado, desc)
+        Assert.Equal(2, Ventana.ROII_paqueteCmbo.Items.Count)
+        Assert.Equal(11, ControlAdminXML.tablaPeriodosROII(New Date(2026, 11, 30)))
+        Assert.True(Instalar(stubConfig, desc), desc)
+    End Sub
+
+    <Fact>
+    Public Sub LaBarraDeEstadoMuestraLaVersionDelFramework()
+        Llamar("MostrarNombreParticipante", "SAFI Ejemplo S.A.")
+
+        Assert.Equal(".Net Framework: 4.8 o superior", Ventana.PanelAdicional.Text)
+        Assert.Equal("4.7.2", Llamar("CheckFor45PlusVersion", 461808))
+    End Sub
+
+    <Fact>
     Public Sub LasVersionesDeValidacionIMSeLeenDeConvertidorCarteras()
         Dim versiones = Generales.getVersionesValidacionesIM()
 

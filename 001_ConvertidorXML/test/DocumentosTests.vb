@@ -47,6 +47,10 @@ Public Class DocumentosTests
         Dim grande As String = Archivo(".pdf")
         File.WriteAllBytes(grande, New Byte(1048576) {})
         Assert.Contains("No se permite incluir documentos con longitud mayor a 1048576 bytes.", Incluir(grande))
+        Dim abierto As String = Archivo(".pdf", "%PDF-1.4 informe")
+        Using bloqueo As New FileStream(abierto, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Record.Exception(Sub() Incluir(abierto))
+        End Using
         Assert.Equal(0, Ventana.ArbolDocs.Nodes(0).Nodes.Count)
 
         Assert.Empty(Incluir(Archivo(".pdf", "%PDF-1.4 informe")))

@@ -126,6 +126,22 @@ Public Class InmobiliariosTests
     End Sub
 
     <Fact>
+    Public Sub UnaMorosidadRechazadaSeInformaYNoSeExporta()
+        NuevoPaquete(0)
+        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
+        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
+        Dim morosidad As String = Archivo(".txt", Moroso)
+        Ejecutar("iIncluirArchivoMOROSIDAD", morosidad)
+        File.WriteAllLines(morosidad, {Moroso.Replace(vbTab & "45" & vbTab, vbTab & "4,5" & vbTab)})
+        Dim salida As String = Destino()
+
+        Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoInmobiliario"))
+
+        Assert.Contains(" Errores de validación de Información de Morosidad para FINM01 en " & morosidad, Bitacora(ARCH_RESULTADOS_XML))
+        Assert.Empty(Directory.GetFiles(salida))
+    End Sub
+
+    <Fact>
     Public Sub DeclararCeroMorosidadYExcluirUnArchivo()
         NuevoPaquete(0)
         Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))

@@ -46,6 +46,12 @@ Public Class PosicionesAbiertasTests
     Public Sub ValidarInformaElExito()
         NuevoPaquete()
         Assert.Contains("La validación del archivo de Posiciones Abiertas ha sido exitosa.", Ejecutar("iValidarArchivoPA", 0, Archivo(".txt", LineaBuena)))
+
+        Dim latino As String = Archivo(".txt")
+        File.WriteAllText(latino, LineaBuena.Replace("Cliente Uno", "Cliente Núñez"), Text.Encoding.GetEncoding("ISO-8859-1"))
+        Dim paquete As EntidadPaqPosAbierta = Nothing
+        Assert.True(ControlPosicionesAbiertas.ValidarPA(latino, FechaCorte, "", 0, paquete))
+        Assert.Equal("Cliente Núñez", paquete.getLineaPA(1).noCliente)
     End Sub
 
     <Fact>
@@ -64,6 +70,11 @@ Public Class PosicionesAbiertasTests
     <Fact>
     Public Sub IncluirYExcluirArchivos()
         NuevoPaquete()
+        Dim abierto As String = Archivo(".txt", LineaBuena)
+        Using bloqueo As New FileStream(abierto, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Record.Exception(Sub() Ejecutar("iIncluirArchivoPA", 0, abierto))
+        End Using
+        Assert.Equal(0, Ventana.ArbolPA.Nodes(0).Nodes.Count)
         Ejecutar("iIncluirArchivoPA", 0, Archivo(".txt", LineaBuena, LineaBuena.Replace("123", "124")))
         Dim nodo As TreeNode = Ventana.ArbolPA.Nodes.Find("idPaquete_5_SAFI01", True)(0)
         Assert.Equal("Cantidad de Operaciones presentes en el archivo: 2", nodo.Nodes(1).Text)
@@ -105,6 +116,21 @@ Public Class PosicionesAbiertasTests
         Assert.Equal("CRG0000B12H1", regulados(0).SelectSingleNode("PAQUETE/LINEA_POS_ABIERTA/CO_ISIN").InnerText)
         Assert.Equal(0, regulados(1).SelectNodes("PAQUETE/LINEA_POS_ABIERTA").Count)
         Assert.Contains("No hay Operaciones Abiertas a Plazo que reportar.", Bitacora(ARCH_RESULTADOS_XML))
+    End Sub
+
+    <Fact>
+    Public Sub UnArchivoRechazadoNoSeOcultaTrasOtroValido()
+        NuevoPaquete()
+        Dim primero As String = Archivo(".txt", LineaBuena)
+        Ejecutar("iIncluirArchivoPA", 0, primero)
+        Ejecutar("iIncluirArchivoPA", 1, Archivo(".txt", LineaBuena))
+        File.WriteAllLines(primero, {LineaBuena.Replace("CRC", "XXX")})
+        Dim salida As String = Destino()
+
+        Responder(DialogResult.Yes, Sub() Llamar("iProcesarArchivoPA"))
+
+        Assert.Contains(" Errores en el archivo de Operaciones Abiertas " & primero, Bitacora(ARCH_RESULTADOS_XML))
+        Assert.Empty(Directory.GetFiles(salida))
     End Sub
 
 End Class
