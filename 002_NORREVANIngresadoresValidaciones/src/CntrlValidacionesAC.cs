@@ -224,7 +224,7 @@ namespace NORREVAN.Ingresadores.ValidacionesAC
 
                 // Validación según expresión regular incluida en el maestro de tipos de identificaciones SINPE
                 TipoIdentificacionSinpe pTipoIdSinpe = (from x in ListaTipoIdentificacionVálidos
-                                                        where x.CoTipoIdentificacion.ToString() == pLinea.TipoIdentificación
+                                                        where x.CoTipoIdentificacion.Trim() == pLinea.TipoIdentificación.Trim()
                                                         select x).FirstOrDefault();
                 if (pTipoIdSinpe != null)
                 {

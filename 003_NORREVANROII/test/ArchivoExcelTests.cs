@@ -66,6 +66,10 @@ namespace NORREVAN.ROII.Tests
             cntrl.procesarArchivoExcel(Libro(10, new object[] { "OP1", "1" }));
 
             Assert.Contains(cntrl.ErroresValidacion, e => e.Key == CntrlOperacionesInternacionales.Archivo.ARCHIVO_KEY && e.Value == "El archivo utiliza menos de 15 campos");
+
+            cntrl = Controlador();
+            cntrl.procesarArchivoExcel(Libro(0));
+            Assert.Contains(cntrl.ErroresValidacion, e => e.Key == CntrlOperacionesInternacionales.Archivo.ARCHIVO_KEY && e.Value == "No se permite cargar archivos sin líneas");
         }
     }
 }

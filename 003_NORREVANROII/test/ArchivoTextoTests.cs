@@ -79,5 +79,19 @@ namespace NORREVAN.ROII.Tests
 
             Assert.Equal(CntrlOperacionesInternacionales.Archivo.ARCHIVO_KEY, Assert.Single(cntrl.ErroresValidacion).Key);
         }
+
+        [Fact]
+        public void UnArchivoXmlQueNoSePuedeLeerEsUnErrorDelArchivo()
+        {
+            foreach (string ruta in new[] { Path.Combine(Path.GetTempPath(), "no-existe.xml"), Archivo(".xml", "<OPERACIONES_INTERNACIONALES>"),
+                                            Archivo(".xml", "<OPERACIONES_INTERNACIONALES><REGULADO /></OPERACIONES_INTERNACIONALES>") })
+            {
+                var cntrl = Controlador();
+                cntrl.inicializarArchivoXML(ruta);
+                cntrl.validarArchivoXML();
+
+                Assert.Contains(cntrl.ErroresValidacion, e => e.Key == CntrlOperacionesInternacionales.Archivo.ARCHIVO_KEY);
+            }
+        }
     }
 }

@@ -25,10 +25,16 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             {
                 ExcelPackage pkg = crearPaqueteExcel();
                 validarPaquete(pkg);
-                if (pkg != null) { 
+                if (pkg != null && pkg.Workbook.Worksheets.Count() > 0) { 
                     datos = pkg.Workbook.Worksheets.First();
-                    validarCantidadColumnasXHoja();
-                    leerLineas();
+                    // Dimension is null for a worksheet without cells.
+                    if (datos.Dimension == null)
+                        ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, "No se permite cargar archivos sin líneas"));
+                    else
+                    {
+                        validarCantidadColumnasXHoja();
+                        leerLineas();
+                    }
                 }
             }
             base.validarArchivo();
@@ -43,7 +49,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
         private void validarCantidadColumnasXHoja()
         {
             
-            // Dimension is null for a worksheet without cells, and this line would then throw.
+            // validarArchivo calls this only for a worksheet with cells, whose Dimension is set.
             if (datos.Dimension.End.Column < cantidadColumnas)
             {
                 ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, String.Format("El archivo utiliza menos de {0} campos", cantidadColumnas)));

@@ -65,9 +65,9 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             }
             sr.Close();
 
-            // counter includes blank lines, so a file of only blank lines passes this check but
-            // yields no operations.
-            if (counter == 0)
+            // Every non-blank line adds an operation or an error, so neither means the file has
+            // only blank lines, or none.
+            if (this.lineas.Count == 0 && this.ErroresValidacion.Count == 0)
                 this.ErroresValidacion.Add(new KeyValuePair<string, string>(Archivo.ARCHIVO_KEY, "No se permite cargar archivos sin líneas"));
             
             base.leerLineas();

@@ -10,7 +10,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
 {
     /// <summary>
     /// XML file: the header, package and regulated entity are read in Init, before validarRuta
-    /// runs.
+    /// runs. A file that exists but cannot be read so is a file error.
     /// </summary>
     public class ArchivoXML : Archivo
     {
@@ -37,26 +37,32 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             // DTDs are prohibited and no resolver is used, so no external entities are fetched.
             settings.DtdProcessing = DtdProcessing.Prohibit;
             settings.XmlResolver = null;
-            // Opens ruta directly, so a missing file throws here rather than being reported by
-            // validarRuta.
-            using (XmlReader reader = XmlReader.Create(this.ruta, settings))
-                this.xdoc = XDocument.Load(reader);
-            // FirstOrDefault yields null when ENCABEZADO is absent, and the next line then throws;
-            // a missing child element throws inside the Select.
-            var encabezado = xdoc.Descendants("ENCABEZADO").Select(enc => new { Periodicidad = XmlConvert.ToInt32(enc.Element("PERIODICIDAD").Value), Periodo = XmlConvert.ToInt32(enc.Element("PERIODO").Value), año = XmlConvert.ToInt32(enc.Element("ANIO").Value) }).FirstOrDefault();
-            this.coPeriodicidad = encabezado.Periodicidad;
-            this.nuAño = encabezado.año;
-            this.nuPeriodo = encabezado.Periodo;
-            var paquete = xdoc.Descendants("PAQUETE").Select(p => new { Paquete = XmlConvert.ToInt32(p.Element("CO_PAQUETE").Value) }).FirstOrDefault();
-            this.coPaquete = paquete.Paquete;
-            var regulado = xdoc.Descendants("REGULADO").Select(r => new { coRegulado = r.Element("CO_REGULADO").Value, tipoRegulado = XmlConvert.ToInt32(r.Element("TIPO_REGULADO").Value) }).FirstOrDefault();
-            this.coRegulado = regulado.coRegulado;
-            this.coRol = regulado.tipoRegulado;
+            // A missing file is left to validarRuta. Malformed XML, or an ENCABEZADO, PAQUETE or
+            // REGULADO that is absent or lacks a child, throws and is reported here.
+            try
+            {
+                using (XmlReader reader = XmlReader.Create(this.ruta, settings))
+                    this.xdoc = XDocument.Load(reader);
+                var encabezado = xdoc.Descendants("ENCABEZADO").Select(enc => new { Periodicidad = XmlConvert.ToInt32(enc.Element("PERIODICIDAD").Value), Periodo = XmlConvert.ToInt32(enc.Element("PERIODO").Value), año = XmlConvert.ToInt32(enc.Element("ANIO").Value) }).FirstOrDefault();
+                this.coPeriodicidad = encabezado.Periodicidad;
+                this.nuAño = encabezado.año;
+                this.nuPeriodo = encabezado.Periodo;
+                var paquete = xdoc.Descendants("PAQUETE").Select(p => new { Paquete = XmlConvert.ToInt32(p.Element("CO_PAQUETE").Value) }).FirstOrDefault();
+                this.coPaquete = paquete.Paquete;
+                var regulado = xdoc.Descendants("REGULADO").Select(r => new { coRegulado = r.Element("CO_REGULADO").Value, tipoRegulado = XmlConvert.ToInt32(r.Element("TIPO_REGULADO").Value) }).FirstOrDefault();
+                this.coRegulado = regulado.coRegulado;
+                this.coRol = regulado.tipoRegulado;
+            }
+            catch (Exception)
+            {
+                if (File.Exists(this.ruta))
+                    ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, "El archivo indicado está corrupto, se encuentra abierto en otra aplicación o no corresponde a un archivo xml"));
+            }
         }
 
         public override void validarArchivo()
         {
-            if (validarRuta() && validarExtension())
+            if (validarRuta() && validarExtension() && this.xdoc != null)
             {
                 this.leerLineas();
             }

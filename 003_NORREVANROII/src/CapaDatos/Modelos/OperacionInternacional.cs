@@ -118,16 +118,15 @@ namespace NORREVAN.ROII.CapaDatos.Modelos
                 (this.MonedaLiquidacion.Equals(o.MonedaLiquidacion))        &&
                 (this.Custodio.Equals(o.Custodio))          &&
                 (this.Entidad.Equals(o.Entidad));
-            if (((this.fechaNegociacion is DateTime) != (o.fechaLiquidacion is DateTime)) &&
+            if (((this.fechaNegociacion is DateTime) != (o.fechaNegociacion is DateTime)) &&
                 ((this.fechaLiquidacion is DateTime) == (o.fechaLiquidacion is DateTime)) &&
                 ((this.precio is decimal) == (o.precio is decimal)))
                 return false;
 
-            // A null date or precio on this side skips that comparison, so it does not make the
-            // objects unequal.
-            resultado = ((this.fechaNegociacion == null) ? resultado : this.fechaNegociacion.Equals(o.fechaNegociacion)) && resultado;
-            resultado = ((this.fechaLiquidacion == null) ? resultado : this.fechaLiquidacion.Equals(o.fechaLiquidacion)) && resultado;
-            resultado = ((this.precio == null) ? resultado : this.precio.Equals(o.precio)) && resultado;
+            // A null date or precio equals only a null one on the other side.
+            resultado = Equals(this.fechaNegociacion, o.fechaNegociacion) && resultado;
+            resultado = Equals(this.fechaLiquidacion, o.fechaLiquidacion) && resultado;
+            resultado = Equals(this.precio, o.precio) && resultado;
             return resultado;
         }
 
