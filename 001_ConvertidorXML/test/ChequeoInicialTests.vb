@@ -5,10 +5,6 @@ Public Class ChequeoInicialTests
 
     Public Sub New()
         Assert.NotNull(Ventana)
-        ' An earlier installation leaves its reader of the schema to the collector, and
-        ' ChequeoInicial opens the schema for itself alone.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
     End Sub
 
     <Fact>
