@@ -448,8 +448,9 @@ Module ControlAdminXML
                 .Validate(Nothing)
             End With
             ' An empty string means the document loaded and validated, and only
-            ' XmlSchemaValidationException becomes a message. Any other exception, such as malformed XML or an unreadable schema, reaches
-            ' the caller. ActualizarConfiguracion shows it through Err.Description.
+            ' XmlSchemaValidationException becomes a message. Any other exception, such as
+            ' malformed XML or an unreadable schema, reaches the caller. ActualizarConfiguracion
+            ' shows it through Err.Description.
             VerificarContraEsquema = ""
 
         Catch ex As XmlSchemaValidationException

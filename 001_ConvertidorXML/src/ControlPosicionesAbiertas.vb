@@ -628,8 +628,8 @@ Module ControlPosicionesAbiertas
                         LineasArchivo = New StreamReader(ruta, System.Text.Encoding.Default, True)
 
                         ' The file is read in the machine's ANSI code page unless a byte order
-                        ' mark says otherwise, as the output is ISO-8859-1, and the length limits
-                        ' in ValidarDatos count decoded characters.
+                        ' mark says otherwise, as the custody ledger is, and the length limits in
+                        ' ValidarDatos count decoded characters.
                         While Not LineasArchivo.EndOfStream
 
                             linea = LineasArchivo.ReadLine()

@@ -401,8 +401,8 @@ Partial Class frmPrincipal
 InsertaNodo:
 
         ' Reached only through On Error from the duplicate check above, since Exit Sub keeps the
-        ' normal path out. Keys follow idPaquete_<paq>_<codigo>, for example package 7 and code "123" give
-        ' "idPaquete_7_123". That key lets the duplicate check find the entry again.
+        ' normal path out. Keys follow idPaquete_<paq>_<codigo>, for example package 7 and code
+        ' "123" give "idPaquete_7_123". That key lets the duplicate check find the entry again.
         ArbolDocs.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & CStr(paq) & "_" & codigo, ReguladoDocCmbo.Text, 1, 2)
         ' numHijosDoc goes into the child keys and is bumped after each insert. This keeps the
         ' Path and Paq keys distinct between entries, for example idInfo1Path and then

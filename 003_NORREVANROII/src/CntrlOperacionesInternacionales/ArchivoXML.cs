@@ -10,7 +10,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
 {
     /// <summary>
     /// XML file: the header, package and regulated entity are read in Init, before validarRuta
-    /// runs. A file that exists but cannot be read so is a file error.
+    /// runs. A file that exists but cannot be read that way is a file error.
     /// </summary>
     public class ArchivoXML : Archivo
     {
