@@ -607,9 +607,8 @@ CloseEdit1:
 
     Private Sub BuscarTxtBtnNEW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BuscarTxtBtnNEW.Click
 
-        If (AbrirCartDlgOpen.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            ArchOrigenTxt.Text = AbrirCartDlgOpen.FileName
-        End If
+        If (AbrirCartDlgOpen.ShowDialog() <> Windows.Forms.DialogResult.OK) Then Exit Sub
+        ArchOrigenTxt.Text = AbrirCartDlgOpen.FileName
 
     End Sub
 

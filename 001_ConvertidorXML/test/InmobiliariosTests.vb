@@ -42,6 +42,19 @@ Public Class InmobiliariosTests
         Return Responder(respuesta, Sub() Llamar(rutina))
     End Function
 
+    ''' <summary>
+    ''' A new package with FINM01's properties, tenants and delinquency files included, as the
+    ''' toolbar includes them; returns the delinquency file's path.
+    ''' </summary>
+    Private Function PaqueteConLosTresArchivos() As String
+        NuevoPaquete(0)
+        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
+        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
+        Dim morosidad As String = Archivo(".txt", Moroso)
+        Ejecutar("iIncluirArchivoMOROSIDAD", morosidad)
+        Return morosidad
+    End Function
+
     <Fact>
     Public Sub CrearYBorrarPaquete()
         NuevoPaquete(0)
@@ -106,10 +119,7 @@ Public Class InmobiliariosTests
 
     <Fact>
     Public Sub IncluirLosTresArchivosYGenerarElXml()
-        NuevoPaquete(0)
-        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
-        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
-        Ejecutar("iIncluirArchivoMOROSIDAD", Archivo(".txt", Moroso))
+        PaqueteConLosTresArchivos()
         Dim paquete As TreeNode = Ventana.ArbolIM.Nodes.Find("idPaqueteFINM01", True)(0)
         Assert.Equal({"idInfoFINM01Paq", "idInfoFINM01Inmuebles", "idInfoFINM01Inquilinos", "idInfoFINM01Morosidad"}, paquete.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray())
         Dim salida As String = Destino()
@@ -127,11 +137,7 @@ Public Class InmobiliariosTests
 
     <Fact>
     Public Sub UnaMorosidadRechazadaSeInformaYNoSeExporta()
-        NuevoPaquete(0)
-        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
-        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
-        Dim morosidad As String = Archivo(".txt", Moroso)
-        Ejecutar("iIncluirArchivoMOROSIDAD", morosidad)
+        Dim morosidad As String = PaqueteConLosTresArchivos()
         File.WriteAllLines(morosidad, {Moroso.Replace(vbTab & "45" & vbTab, vbTab & "4,5" & vbTab)})
         Dim salida As String = Destino()
 
@@ -161,10 +167,7 @@ Public Class InmobiliariosTests
 
     <Fact>
     Public Sub UnFondoSinMorosidadNoSeExportaConLaDeOtro()
-        NuevoPaquete(0)
-        Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", Inmuebles))
-        Ejecutar("iIncluirArchivoINQUILINO", Archivo(".txt", Inquilinos))
-        Ejecutar("iIncluirArchivoMOROSIDAD", Archivo(".txt", Moroso))
+        PaqueteConLosTresArchivos()
         Ventana.FondosInmobiliariosCmbo.SelectedIndex = 1
         Ejecutar("iIncluirArchivoINMUEBLE", Archivo(".txt", "201" & vbTab & "800000" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "800000" & vbTab & "0" & vbTab & "100",
                                                  "202" & vbTab & "300000" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "300000" & vbTab & "0" & vbTab & "0"))

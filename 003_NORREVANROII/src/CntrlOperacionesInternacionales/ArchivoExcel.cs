@@ -27,14 +27,8 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
                 validarPaquete(pkg);
                 if (pkg != null && pkg.Workbook.Worksheets.Count() > 0) { 
                     datos = pkg.Workbook.Worksheets.First();
-                    // Dimension is null for a worksheet without cells.
-                    if (datos.Dimension == null)
-                        ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, "No se permite cargar archivos sin líneas"));
-                    else
-                    {
-                        validarCantidadColumnasXHoja();
-                        leerLineas();
-                    }
+                    validarCantidadColumnasXHoja();
+                    leerLineas();
                 }
             }
             base.validarArchivo();
@@ -49,8 +43,8 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
         private void validarCantidadColumnasXHoja()
         {
             
-            // validarArchivo calls this only for a worksheet with cells, whose Dimension is set.
-            if (datos.Dimension.End.Column < cantidadColumnas)
+            // Dimension is null for a worksheet without cells, which leerLineas reports.
+            if (datos.Dimension != null && datos.Dimension.End.Column < cantidadColumnas)
             {
                 ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, String.Format("El archivo utiliza menos de {0} campos", cantidadColumnas)));
             }
@@ -65,6 +59,11 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
 
         protected override void leerLineas()
         {            
+            if (datos.Dimension == null)
+            {
+                ErroresValidacion.Add(new KeyValuePair<string, string>(ARCHIVO_KEY, "No se permite cargar archivos sin líneas"));
+                return;
+            }
             var start = datos.Dimension.Start;
             var end = datos.Dimension.End;
             bool mostrarLineas = false;

@@ -41,17 +41,17 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             // REGULADO that is absent or lacks a child, throws and is reported here.
             try
             {
-                using (XmlReader reader = XmlReader.Create(this.ruta, settings))
-                    this.xdoc = XDocument.Load(reader);
-                var encabezado = xdoc.Descendants("ENCABEZADO").Select(enc => new { Periodicidad = XmlConvert.ToInt32(enc.Element("PERIODICIDAD").Value), Periodo = XmlConvert.ToInt32(enc.Element("PERIODO").Value), año = XmlConvert.ToInt32(enc.Element("ANIO").Value) }).FirstOrDefault();
-                this.coPeriodicidad = encabezado.Periodicidad;
-                this.nuAño = encabezado.año;
-                this.nuPeriodo = encabezado.Periodo;
-                var paquete = xdoc.Descendants("PAQUETE").Select(p => new { Paquete = XmlConvert.ToInt32(p.Element("CO_PAQUETE").Value) }).FirstOrDefault();
-                this.coPaquete = paquete.Paquete;
-                var regulado = xdoc.Descendants("REGULADO").Select(r => new { coRegulado = r.Element("CO_REGULADO").Value, tipoRegulado = XmlConvert.ToInt32(r.Element("TIPO_REGULADO").Value) }).FirstOrDefault();
-                this.coRegulado = regulado.coRegulado;
-                this.coRol = regulado.tipoRegulado;
+            using (XmlReader reader = XmlReader.Create(this.ruta, settings))
+                this.xdoc = XDocument.Load(reader);
+            var encabezado = xdoc.Descendants("ENCABEZADO").Select(enc => new { Periodicidad = XmlConvert.ToInt32(enc.Element("PERIODICIDAD").Value), Periodo = XmlConvert.ToInt32(enc.Element("PERIODO").Value), año = XmlConvert.ToInt32(enc.Element("ANIO").Value) }).FirstOrDefault();
+            this.coPeriodicidad = encabezado.Periodicidad;
+            this.nuAño = encabezado.año;
+            this.nuPeriodo = encabezado.Periodo;
+            var paquete = xdoc.Descendants("PAQUETE").Select(p => new { Paquete = XmlConvert.ToInt32(p.Element("CO_PAQUETE").Value) }).FirstOrDefault();
+            this.coPaquete = paquete.Paquete;
+            var regulado = xdoc.Descendants("REGULADO").Select(r => new { coRegulado = r.Element("CO_REGULADO").Value, tipoRegulado = XmlConvert.ToInt32(r.Element("TIPO_REGULADO").Value) }).FirstOrDefault();
+            this.coRegulado = regulado.coRegulado;
+            this.coRol = regulado.tipoRegulado;
             }
             catch (Exception)
             {
