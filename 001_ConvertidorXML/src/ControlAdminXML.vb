@@ -638,7 +638,7 @@ Module ControlAdminXML
         ' stop at or skip them; more entries raise IndexOutOfRangeException. The section must
         ' exist, because SelectSingleNode returns Nothing otherwise and ChildNodes then throws.
         ' Children are read by position: 0 code, 1 description.
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsCanalVenta
             nodeList(i).CoCanalVenta = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -658,7 +658,7 @@ Module ControlAdminXML
         Dim nodeList() As clsTipoTitulo
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsTipoTitulo
             ' CType raises InvalidCastException on text that is not a number, and
@@ -681,7 +681,7 @@ Module ControlAdminXML
         Dim nodeList() As clsEstandarizacion
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsEstandarizacion
             nodeList(i).CoEstandarizacion = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Short)
@@ -701,7 +701,7 @@ Module ControlAdminXML
         Dim nodeList() As clsSectorEmisor
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsSectorEmisor
             nodeList(i).CoSectorEmisor = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Short)
@@ -721,7 +721,7 @@ Module ControlAdminXML
         Dim nodeList() As clsSociedadClasificadora
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsSociedadClasificadora
             nodeList(i).CoSociedadClasificadora = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -744,7 +744,7 @@ Module ControlAdminXML
         Dim pos As Short
         pos = 0
         ' 5001 slots for the ratings of all calificadoras together.
-        ReDim nodeList(5000)
+        ReDim nodeList(MAX_ARREGLO_MED)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             ' XmlNodeList returns Nothing for an index past its end. A calificadora without a
             ' fourth child (its rating list) is skipped instead of failing.
@@ -773,7 +773,7 @@ Module ControlAdminXML
         Dim nodeList() As clsMoneda
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsMoneda
             nodeList(i).CoMoneda = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -793,7 +793,7 @@ Module ControlAdminXML
         Dim nodeList() As clsOperacion
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsOperacion
             nodeList(i).CoOperacion = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -812,7 +812,7 @@ Module ControlAdminXML
         Dim nodeList() As clsPeriodicidad
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsPeriodicidad
             nodeList(i).CoPeriodicidad = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Int16)
@@ -832,7 +832,7 @@ Module ControlAdminXML
         Dim nodeList() As clsBaseCalculo
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsBaseCalculo
             nodeList(i).CoBaseCalculo = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Int16)
@@ -852,7 +852,7 @@ Module ControlAdminXML
         Dim nodeList() As clsCustodio
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsCustodio
             nodeList(i).CoCustodio = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -872,7 +872,7 @@ Module ControlAdminXML
         Dim nodeList() As clsInstrumentoFicticio
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsInstrumentoFicticio
             nodeList(i).NmInstrumento = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -893,7 +893,7 @@ Module ControlAdminXML
         Dim i As Int16
 
         ' 5001 slots here instead of 371.
-        ReDim nodeList(5000)
+        ReDim nodeList(MAX_ARREGLO_MED)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsInstrumento
             nodeList(i).nmInstrumentoSuby = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -912,7 +912,7 @@ Module ControlAdminXML
         Dim nodeList() As clsEmisor
         Dim i As Int16
 
-        ReDim nodeList(5000)
+        ReDim nodeList(MAX_ARREGLO_MED)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsEmisor
             nodeList(i).nmEmisor = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -931,7 +931,7 @@ Module ControlAdminXML
         Dim nodeList() As clsPuestosBNV
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsPuestosBNV
             nodeList(i).coPuestoContraparte = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -950,7 +950,7 @@ Module ControlAdminXML
         Dim nodeList() As clsTipoIdentificacion
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsTipoIdentificacion
             nodeList(i).CoTipoIdentificacion = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -971,7 +971,7 @@ Module ControlAdminXML
         Dim nodeList() As clsTiposDepositario
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsTiposDepositario
             nodeList(i).CoTipoDepositario = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -993,7 +993,7 @@ Module ControlAdminXML
         Dim nodeList() As clsEstadoInstrumento
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsEstadoInstrumento
             nodeList(i).CoEstadoInstrumento = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -1013,7 +1013,7 @@ Module ControlAdminXML
         Dim nodeList() As clsTiposInstrumentoDepositario
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsTiposInstrumentoDepositario
             nodeList(i).CoTipoInstrumentoDepositario = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -1093,7 +1093,7 @@ Module ControlAdminXML
         Dim nodeList() As clsFechaFeriado
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsFechaFeriado
             ' Each FERIADOS child is itself the date, and its whole text is parsed with the
@@ -1119,7 +1119,7 @@ Module ControlAdminXML
         Dim nodeList() As clsRegulado
         Dim i As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             nodeList(i) = New clsRegulado
             nodeList(i).CoRegulado = Trim(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText)
@@ -1141,7 +1141,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
 
         Try
             j = 0
@@ -1180,7 +1180,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
 
         Try
             j = 0
@@ -1213,7 +1213,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
 
         j = 0
         For i = 0 To xmlTarget.ChildNodes.Count - 1
@@ -1242,7 +1242,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
 
         j = 0
         For i = 0 To xmlTarget.ChildNodes.Count - 1
@@ -1272,7 +1272,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
 
         j = 0
         For i = 0 To xmlTarget.ChildNodes.Count - 1
@@ -1329,7 +1329,7 @@ Module ControlAdminXML
         Dim j As Int16
         Dim pos As Int16
         pos = 0
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             ' Every package needs a child at index 5 (the role list); otherwise ChildNodes(5) is
             ' Nothing and the access throws. pos runs over all packages, so the 371 slots hold the
@@ -1362,7 +1362,7 @@ Module ControlAdminXML
         Dim pos As Int16
         pos = 0
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             If coPaq = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Int16) Then
                 For j = 0 To xmlTarget.ChildNodes(i).ChildNodes(5).ChildNodes.Count - 1
@@ -1416,7 +1416,7 @@ Module ControlAdminXML
         Dim i As Int16
         Dim j As Int16
 
-        ReDim nodeList(370)
+        ReDim nodeList(MAX_ARREGLO_PEQ)
         For i = 0 To xmlTarget.ChildNodes.Count - 1
             If coPaq = CType(xmlTarget.ChildNodes(i).ChildNodes(0).InnerText, Int16) Then
                 For j = 0 To xmlTarget.ChildNodes(i).ChildNodes(4).ChildNodes.Count - 1
@@ -1592,7 +1592,7 @@ Module ControlAdminXML
             ' At most the first 50 regulados are checked. The file is accepted if any of them has
             ' a role in ListaRolesParticipantesPermitidos. And evaluates both sides, which stays
             ' in range because getInfoRegulados allocates 5001 slots.
-            While tablaRegulados(pos) IsNot Nothing And pos < 50
+            While tablaRegulados(pos) IsNot Nothing And pos < MaxProductos
                 existeParticipanteEnArchivoConfig = (existeParticipanteEnArchivoConfig Or EsRolParticipantePermitido(tablaRegulados(pos).CoRol))
                 pos = CType(pos + 1, Short)
             End While
@@ -1656,7 +1656,7 @@ Module ControlAdminXML
                 ReguladoAuxiliarCustodiaCmbo.Items.Clear()
                 ' The same 50-entry limit applies. Every regulado goes into the four combos
                 ' whatever its role.
-                While TRegulados(pos) IsNot Nothing And pos < 50
+                While TRegulados(pos) IsNot Nothing And pos < MaxProductos
 
                     ReguladoCmbo.Items.Add(TRegulados(pos).CoRegulado & " : " & TRegulados(pos).DeRegulado)
                     ReguladoDocCmbo.Items.Add(TRegulados(pos).CoRegulado & " : " & TRegulados(pos).DeRegulado)
@@ -1679,7 +1679,7 @@ Module ControlAdminXML
                 'Fondos Inmobiliarios
                 pos = 0
                 FondosInmobiliariosCmbo.Items.Clear()
-                While TRegulados(pos) IsNot Nothing And pos < 50
+                While TRegulados(pos) IsNot Nothing And pos < MaxProductos
 
                     ' hasInmuebles is set by getInfoRegulados only for regulados that carry an
                     ' inmueble list.
@@ -1841,9 +1841,9 @@ Module ControlAdminXML
 
         ' Capacity is 5001 regulados, and 10001 inmuebles and 10001 inquilinos in total. The two
         ' counters run across the whole file, not per regulado.
-        ReDim tabInquilinos(10000)
-        ReDim tabInmuebles(10000)
-        ReDim tabRegulados(5000)
+        ReDim tabInquilinos(MAX_ARREGLO_GRA)
+        ReDim tabInmuebles(MAX_ARREGLO_GRA)
+        ReDim tabRegulados(MAX_ARREGLO_MED)
 
         Dim i As Int16
         Dim j As Int16

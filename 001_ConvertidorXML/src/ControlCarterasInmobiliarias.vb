@@ -182,7 +182,7 @@ Module ControlCarterasInmobiliarias
 
     ''' <summary>
     ''' Rejects more than two digits after the first occurrence of the value
-    ''' CultureInfo.GetEntry(14) returns. It reads the typed entity, so the text checked is that
+    ''' CultureInfo.GetEntry(LOCALE_SDECIMAL) returns. It reads the typed entity, so the text checked is that
     ''' entity's value converted back to String, not the original line.
     ''' </summary>
     Private Sub validarDigitosInquilinos(ByRef inquilino As EntidadInquilino, ByVal numLinea As Short, ByRef mensajes As String)
@@ -194,7 +194,7 @@ Module ControlCarterasInmobiliarias
         Dim sepDecTemp As String
         Dim pos As Short
         Dim porcionTemp As String
-        sepDecTemp = CultureInfo.GetEntry(14)
+        sepDecTemp = CultureInfo.GetEntry(LOCALE_SDECIMAL)
         ' InStr is 1-based, and Right keeps the Len - pos characters after the match. If the
         ' separator is the 5th character of the 8-character text "1234.567", Right takes 8 - 5 = 3
         ' characters, "567", which exceeds 2. No match gives 0 and the check is skipped, so whole
@@ -202,16 +202,16 @@ Module ControlCarterasInmobiliarias
         pos = InStr(1, rentaTemp, sepDecTemp, CompareMethod.Text)
         If pos > 0 Then
             porcionTemp = Right(rentaTemp, Len(rentaTemp) - pos)
-            If Len(porcionTemp) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Renta no puede tener más de " & 2 & " decimales." + vbCrLf & vbCrLf
+            If Len(porcionTemp) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Renta no puede tener más de " & DECIMALES_MONTO & " decimales." + vbCrLf & vbCrLf
             End If
         End If
 
         pos = InStr(1, areaTemp, sepDecTemp, CompareMethod.Text)
         If pos > 0 Then
             porcionTemp = Right(areaTemp, Len(areaTemp) - pos)
-            If Len(porcionTemp) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Area Arrendada no puede tener más de " & 2 & " decimales." + vbCrLf & vbCrLf
+            If Len(porcionTemp) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Area Arrendada no puede tener más de " & DECIMALES_MONTO & " decimales." + vbCrLf & vbCrLf
             End If
         End If
 
@@ -233,26 +233,26 @@ Module ControlCarterasInmobiliarias
         Dim pos As Short
         Dim porcionTemp As String
 
-        sepDecTemp = CultureInfo.GetEntry(14)
+        sepDecTemp = CultureInfo.GetEntry(LOCALE_SDECIMAL)
         pos = InStr(1, moroso.moCuentaCobrar.ToString, sepDecTemp, CompareMethod.Text)
         If pos > 0 Then
             porcionTemp = Right(moCuentaCobrarTemp, Len(moCuentaCobrarTemp) - pos)
-            If Len(porcionTemp) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Cuentas por Cobrar no puede tener más de " & 2 & " decimales." + vbCrLf & vbCrLf
+            If Len(porcionTemp) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Cuentas por Cobrar no puede tener más de " & DECIMALES_MONTO & " decimales." + vbCrLf & vbCrLf
             End If
         End If
         pos = InStr(1, moroso.moEstimacionIncobrable.ToString, sepDecTemp, CompareMethod.Text)
         If pos > 0 Then
             porcionTemp = Right(moEstimacionIncobrableTemp, Len(moEstimacionIncobrableTemp) - pos)
-            If Len(porcionTemp) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Estimación por Incobrables no puede tener más de " & 2 & " decimales." + vbCrLf & vbCrLf
+            If Len(porcionTemp) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Estimación por Incobrables no puede tener más de " & DECIMALES_MONTO & " decimales." + vbCrLf & vbCrLf
             End If
         End If
         pos = InStr(1, moroso.moSaldoCuentaOrden.ToString, sepDecTemp, CompareMethod.Text)
         If pos > 0 Then
             porcionTemp = Right(moSaldoCuentaOrdenTemp, Len(moSaldoCuentaOrdenTemp) - pos)
-            If Len(porcionTemp) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Saldo de Cuentas de Orden no puede tener más de " & 2 & " decimales." + vbCrLf & vbCrLf
+            If Len(porcionTemp) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El monto de Saldo de Cuentas de Orden no puede tener más de " & DECIMALES_MONTO & " decimales." + vbCrLf & vbCrLf
             End If
         End If
     End Sub
@@ -283,13 +283,13 @@ Module ControlCarterasInmobiliarias
         valAdquisicion = inmueble.costo
         montoAmpliacionesCapitalizadas = inmueble.ampliaciones
         montoDeterioro = inmueble.deterioro
-        seDec = CultureInfo.GetEntry(14)
+        seDec = CultureInfo.GetEntry(LOCALE_SDECIMAL)
         p = InStr(1, montoFinanciamiento, seDec, CompareMethod.Text)
 
         If p > 0 Then
             rto = Right(montoFinanciamiento, Len(montoFinanciamiento) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Financiamiento no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Financiamiento no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -297,8 +297,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(montoMejorasCapitalizadas, Len(montoMejorasCapitalizadas) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Mejoras capitalizadas no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Mejoras capitalizadas no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -306,8 +306,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(estimacionValuacion, Len(estimacionValuacion) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Estimación por valuación a valor razonable no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Estimación por valuación a valor razonable no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -315,8 +315,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(valorLibros, Len(valorLibros) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Valor en Libros no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Valor en Libros no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -324,8 +324,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(valAdquisicion, Len(valAdquisicion) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Valor de adquisición de inversión en propiedades no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Valor de adquisición de inversión en propiedades no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -333,8 +333,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(montoAmpliacionesCapitalizadas, Len(montoAmpliacionesCapitalizadas) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Ampliaciones capitalizadas no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Ampliaciones capitalizadas no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 
@@ -342,8 +342,8 @@ Module ControlCarterasInmobiliarias
 
         If p > 0 Then
             rto = Right(montoDeterioro, Len(montoDeterioro) - p)
-            If Len(rto) > 2 Then
-                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Deterioro de activos no puede tener más de " & 2 & " decimales." & vbNewLine & vbNewLine
+            If Len(rto) > DECIMALES_MONTO Then
+                mensajes = mensajes & " - Línea " & numLinea & ": El Monto de Deterioro de activos no puede tener más de " & DECIMALES_MONTO & " decimales." & vbNewLine & vbNewLine
             End If
         End If
 

@@ -518,7 +518,7 @@ Module ControlInversionesEmpresas
                     ' Model accounts must be level-5 entries of catalog BG_GF whose code starts
                     ' with 12 or 16 but not with 128 or 129. The numeric prefixes are compared as
                     ' text, so 1601 passes the prefix filter and 1281 does not.
-                    cc2 = cc2.FindAll(Function(cc) cc.NuNivel = 5 And cc.CoCatalogo = CATALOGO_BG_GF And (cc.CoCuenta.ToString.StartsWith("12") Or cc.CoCuenta.ToString.StartsWith("16")) And Not cc.CoCuenta.ToString.StartsWith(128) And Not cc.CoCuenta.ToString.StartsWith(129))
+                    cc2 = cc2.FindAll(Function(cc) cc.NuNivel = NU_NIVEL_5 And cc.CoCatalogo = CATALOGO_BG_GF And (cc.CoCuenta.ToString.StartsWith("12") Or cc.CoCuenta.ToString.StartsWith("16")) And Not cc.CoCuenta.ToString.StartsWith(128) And Not cc.CoCuenta.ToString.StartsWith(129))
                     If cc2.Exists(Function(cc) cc.CoCuenta = cuentaParsed) Then
                     Else
                         mensajes = mensajes & " - Línea " & numLinea & ": " & "El Cuenta Contable (" & inversion.coCuentaModelo.Trim & ") debe estar dentro de los códigos de cuentas autorizados" & vbCrLf & vbCrLf
@@ -543,7 +543,7 @@ Module ControlInversionesEmpresas
                 If IsNumeric(inversion.coCuentaProductos.Trim) And ULong.TryParse(inversion.coCuentaProductos.Trim, cuentaParsed) Then
                     cuentaParsed = CULng(inversion.coCuentaProductos)
                     If inversion.coCuentaProductos.Trim.Length >= 1 And inversion.coCuentaProductos.Trim.Length <= 8 Then
-                        cc2 = cc2.FindAll(Function(cc) cc.NuNivel = 6 And cc.CoCatalogo = CATALOGO_BG_GF _
+                        cc2 = cc2.FindAll(Function(cc) cc.NuNivel = NU_NIVEL_6 And cc.CoCatalogo = CATALOGO_BG_GF _
                             And cc.CoCuenta.ToString.StartsWith(128))
                         If cc2.Exists(Function(cc) cc.CoCuenta = cuentaParsed) Then
                         Else
@@ -1013,7 +1013,7 @@ Module ControlInversionesEmpresas
                     RCapital = ""
                     'se migra el VeR y Req de Capital del XML al regulado
                     ValorRiesgo = Mid(nodos(i).Nodes(0).NextNode.NextNode.Text, Len("Valor en Riesgo: ") + 1)
-                    If coRol = 4 Or coRol = 5 Then
+                    If coRol = RolRegulado.Puesto Or coRol = RolRegulado.SAFI Then
                         'También aplica para Valores.
                         RCapital = Mid(nodos(i).Nodes(0).NextNode.NextNode.NextNode.Text, Len("Requerimiento de Capital: ") + 1)
 

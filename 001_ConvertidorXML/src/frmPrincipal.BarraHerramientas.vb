@@ -101,7 +101,7 @@ Partial Friend Class frmPrincipal
                     ArbolXML.Nodes.Clear()
                     ' The new project takes the periodicity of its first file.
                     ControlCarterasFondos.CoPeriodicidadProyecto = 0
-                    ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), 5, 5)
+                    ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), icoPaquete, icoPaquete)
                     ArbolXML.Nodes("idPadre").Expand()
                     ArbolXML.SelectedNode = ArbolXML.Nodes("idPadre")
                     ' Child node keys are built from numHijos, so restarting at 1 keeps keys
@@ -116,7 +116,7 @@ Partial Friend Class frmPrincipal
                 ControlAdminXML.FechaDeCartera = FechaCartera.Value
                 ArbolXML.Nodes.Clear()
                 ControlCarterasFondos.CoPeriodicidadProyecto = 0
-                ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), 5, 5)
+                ArbolXML.Nodes.Add("idPadre", "Carteras de " & ControlAdminXML.CoParticipante & " para la fecha " & ControlAdminXML.FechaDeCartera.ToString("dd/MM/yyyy"), icoPaquete, icoPaquete)
                 ArbolXML.Nodes("idPadre").Expand()
                 ArbolXML.SelectedNode = ArbolXML.Nodes("idPadre")
                 Me.numHijos = 1
@@ -134,7 +134,7 @@ Partial Friend Class frmPrincipal
                     ArbolIM.Nodes.Clear()
                     ' Split(...)(1) needs a colon in the period text; without one this line
                     ' throws.
-                    ArbolIM.Nodes.Add("idPadre", "Información Inmobiliaria de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIMCmbo.Text, ":")(1) & " del " & AnoIMCmbo.Text, 5, 5)
+                    ArbolIM.Nodes.Add("idPadre", "Información Inmobiliaria de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIMCmbo.Text, ":")(1) & " del " & AnoIMCmbo.Text, icoPaquete, icoPaquete)
                     ArbolIM.Nodes("idPadre").Expand()
                     ArbolIM.SelectedNode = ArbolIM.Nodes("idPadre")
                     ' numHijos is shared with the portfolio tree and is reset here as well.
@@ -152,7 +152,7 @@ Partial Friend Class frmPrincipal
                 End If
             Else
                 ArbolIM.Nodes.Clear()
-                ArbolIM.Nodes.Add("idPadre", "Información Inmobiliaria de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIMCmbo.Text, ":")(1) & " del " & AnoIMCmbo.Text, 5, 5)
+                ArbolIM.Nodes.Add("idPadre", "Información Inmobiliaria de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIMCmbo.Text, ":")(1) & " del " & AnoIMCmbo.Text, icoPaquete, icoPaquete)
                 ArbolIM.Nodes("idPadre").Expand()
                 ArbolIM.SelectedNode = ArbolIM.Nodes("idPadre")
                 Me.numHijos = 1
@@ -234,19 +234,19 @@ Partial Friend Class frmPrincipal
                                                 End If
 
                                                 'Creo un nodo para el archivo
-                                                ArbolXML.Nodes.Find("idPadre", True)(0).Nodes.Add(coIdNodoRegulado, ReguladoCmbo.Text, 1, 2)
+                                                ArbolXML.Nodes.Find("idPadre", True)(0).Nodes.Add(coIdNodoRegulado, ReguladoCmbo.Text, icoFolderFull, icoFolderOpen)
 
                                                 'creo nodos hijo
-                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Path", "Ubicación: " & ArchOrigenTxt.Text, 4, 3)
+                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Path", "Ubicación: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
                                                 ' numHijos is part of each child key, keeping keys
                                                 ' distinct between files added to the same package.
-                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & numLineas, 4, 3)
-                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Paq", "Paquete de información código " & PaqueteCmbo.Text, 4, 3)
-                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "VerAbs", "Valor en Riesgo: " & txtValorRiesgo.Text, 4, 3)
+                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & numLineas, icoFile, icoFileWritten)
+                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "Paq", "Paquete de información código " & PaqueteCmbo.Text, icoFile, icoFileWritten)
+                                                ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "VerAbs", "Valor en Riesgo: " & txtValorRiesgo.Text, icoFile, icoFileWritten)
                                                 ' Matches the rule checked above: only Puesto and
                                                 ' SAFI carry a capital requirement.
                                                 If rolDelRegulado = RolRegulado.Puesto Or rolDelRegulado = RolRegulado.SAFI Then
-                                                    ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "ReqCap", "Requerimiento de Capital: " & txtReqCapital.Text, 4, 3)
+                                                    ArbolXML.Nodes.Find(coIdNodoRegulado, True)(0).Nodes.Add("idInfo" & numHijos & "ReqCap", "Requerimiento de Capital: " & txtReqCapital.Text, icoFile, icoFileWritten)
                                                 End If
                                                 numHijos = numHijos + 1
 
@@ -365,12 +365,12 @@ Err_iIncluirArchivo:
                                 MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                             Else
                                 'Creo un nodo para el archivo
-                                ArbolAuxiliarCustodia.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & paquete & "_" & coRegulado, ReguladoAuxiliarCustodiaCmbo.Text, 1, 2)
+                                ArbolAuxiliarCustodia.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & paquete & "_" & coRegulado, ReguladoAuxiliarCustodiaCmbo.Text, icoFolderFull, icoFolderOpen)
 
                                 'creo nodos hijo
-                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Paq", "Paquete de información código " & PaqueteAuxiliarCustodiaCmbo.Text, 4, 3)
-                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & numLineas, 4, 3)
-                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Path", "Ubicación: " & ArchOrigenTxt.Text, 4, 3)
+                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Paq", "Paquete de información código " & PaqueteAuxiliarCustodiaCmbo.Text, icoFile, icoFileWritten)
+                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & numLineas, icoFile, icoFileWritten)
+                                ArbolAuxiliarCustodia.Nodes.Find("idPaquete_" & paquete & "_" & coRegulado, True)(0).Nodes.Add("idInfo" & numHijosAuxiliarCustodia & "Path", "Ubicación: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
                                 numHijosAuxiliarCustodia = numHijosAuxiliarCustodia + 1
                                 ArbolAuxiliarCustodia.ExpandAll()
 

@@ -53,7 +53,7 @@ Partial Class frmPrincipal
     Private Sub iAyuda()
         ' The parameters go as "" rather than Nothing, which Mono cannot marshal back.
         ShellExecute(Handle.ToInt32, "Open", getRutaManual(), _
-      "", ".", 1)
+      "", ".", SW_SHOWNORMAL)
     End Sub
 
     Private Sub iBorrarPaquete()
@@ -273,7 +273,7 @@ Partial Class frmPrincipal
         ArbolDocs.Nodes.Clear() 'Borra el arbol de procesamiento
         ' Split(...)(1) needs a colon in the period text, or it raises an index error. The root
         ' key "idPadre" is what iIncluirArchivoDoc searches for when it adds children.
-        ArbolDocs.Nodes.Add("idPadre", "Paquetes de Información Documental de " & CoParticipante & " para el periodo" & Split(PeriodoDocCmbo.Text, ":")(1) & " del " & AnoDocCmbo.Text, 5, 5)  'Pone el nodo papa
+        ArbolDocs.Nodes.Add("idPadre", "Paquetes de Información Documental de " & CoParticipante & " para el periodo" & Split(PeriodoDocCmbo.Text, ":")(1) & " del " & AnoDocCmbo.Text, icoPaquete, icoPaquete)  'Pone el nodo papa
 
         'del proyecto documental
         ArbolDocs.Nodes("idPadre").Expand() 'Expande el nodo papa del proyecto
@@ -403,12 +403,12 @@ InsertaNodo:
         ' Reached only through On Error from the duplicate check above, since Exit Sub keeps the
         ' normal path out. Keys follow idPaquete_<paq>_<codigo>, for example package 7 and code
         ' "123" give "idPaquete_7_123". That key lets the duplicate check find the entry again.
-        ArbolDocs.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & CStr(paq) & "_" & codigo, ReguladoDocCmbo.Text, 1, 2)
+        ArbolDocs.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete_" & CStr(paq) & "_" & codigo, ReguladoDocCmbo.Text, icoFolderFull, icoFolderOpen)
         ' numHijosDoc goes into the child keys and is bumped after each insert. This keeps the
         ' Path and Paq keys distinct between entries, for example idInfo1Path and then
         ' idInfo2Path.
-        ArbolDocs.Nodes.Find("idPaquete_" & CStr(paq) & "_" & codigo, True)(0).Nodes.Add("idInfo" & CStr(numHijosDoc) & "Path", "Ubicación: " & ArchOrigenTxt.Text, 4, 3)
-        ArbolDocs.Nodes.Find("idPaquete_" & CStr(paq) & "_" & codigo, True)(0).Nodes.Add("idInfo" & CStr(numHijosDoc) & "Paq", "Paquete de información código " & PaqueteDocCmbo.Text, 4, 3)
+        ArbolDocs.Nodes.Find("idPaquete_" & CStr(paq) & "_" & codigo, True)(0).Nodes.Add("idInfo" & CStr(numHijosDoc) & "Path", "Ubicación: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+        ArbolDocs.Nodes.Find("idPaquete_" & CStr(paq) & "_" & codigo, True)(0).Nodes.Add("idInfo" & CStr(numHijosDoc) & "Paq", "Paquete de información código " & PaqueteDocCmbo.Text, icoFile, icoFileWritten)
         numHijosDoc = numHijosDoc + 1
         'Expande el árbol completo
         ArbolDocs.ExpandAll()
@@ -532,7 +532,7 @@ InsertaNodo:
                 If MsgBox("¿Desea eliminar el paquete que estaba editando?", _
                 MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then
                     ArbolPA.Nodes.Clear() 'Borra el arbol de procesamiento
-                    ArbolPA.Nodes.Add("idPadre", "Paquetes de Posiciones Abiertas a Plazo de " & CoParticipante & " para el periodo con corte " & DTPFechaPA.Value.ToString("dd/MM/yyyy"), 5, 5)
+                    ArbolPA.Nodes.Add("idPadre", "Paquetes de Posiciones Abiertas a Plazo de " & CoParticipante & " para el periodo con corte " & DTPFechaPA.Value.ToString("dd/MM/yyyy"), icoPaquete, icoPaquete)
                     ArbolPA.Nodes("idPadre").Expand()
                     ArbolPA.SelectedNode = ArbolPA.Nodes("idPadre")
                     numHijos = 1
@@ -546,7 +546,7 @@ InsertaNodo:
                 End If
             Else
                 ArbolPA.Nodes.Clear() 'Borra el arbol de procesamiento
-                ArbolPA.Nodes.Add("idPadre", "Paquetes de Posiciones Abiertas a Plazo de " & CoParticipante & " para el periodo con corte " & DTPFechaPA.Value.ToString("dd/MM/yyyy"), 5, 5)
+                ArbolPA.Nodes.Add("idPadre", "Paquetes de Posiciones Abiertas a Plazo de " & CoParticipante & " para el periodo con corte " & DTPFechaPA.Value.ToString("dd/MM/yyyy"), icoPaquete, icoPaquete)
                 ArbolPA.Nodes("idPadre").Expand()
                 ArbolPA.SelectedNode = ArbolPA.Nodes("idPadre")
                 numHijos = 1

@@ -127,7 +127,7 @@ exceptionArchivoConNoExistente:
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de morosidad
         If ControlCarterasInmobiliarias.ValidarArchivoMorosidad(vFechaCorteAnt, soperacion, vArchOrigenTxt, codInFromMorosidadXML, resEntMorosidad) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is left unchanged and the conversion log is shown
             ' instead.
@@ -159,11 +159,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, 1, 2)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de morosidad
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de morosidad
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only here, when a whole package is created, not when a file joins an
             ' existing package.
             numHijos = numHijos + 1
@@ -259,7 +259,7 @@ exceptionArchivoConExistente:
 ' The declaration has no file to validate, so it is added directly.
 exceptionArchivoConNoExistente:
         'Agrega la info al proyecto
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", 4, 3)
+        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
         ' Stops here so this path does not fall into the package-creation handler.
         Exit Sub
 
@@ -275,11 +275,11 @@ exceptionArchivoConExistente:
             ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
         End If
         'Se agrega el código de paquete de información para la información de cartera
-        ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, 1, 2)
+        ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
         'Se agrega con un nodo ya reconocido como paquete de información para el archivo de morosidad
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, 4, 3)
+        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
         'Se agrega con un nodo ya reconocido como archivos de morosidad
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", 4, 3)
+        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
         ' Counted only when a whole package is created.
         numHijos = numHijos + 1
         ArbolIM.ExpandAll()
@@ -384,7 +384,7 @@ exceptionArchivoConNoExistente:
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inmuebles
         If ControlCarterasInmobiliarias.ValidarArchivoInmuebles(vFechaCorteAnt, soperacion, vArchOrigenTxt, codInFromImuXML, resEntInmuebles) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is unchanged and the log is shown.
             ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
@@ -412,11 +412,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, 1, 2)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de inmuebles
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de inmuebles
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only when a whole package is created.
             numHijos = numHijos + 1
             ArbolIM.ExpandAll()
@@ -538,7 +538,7 @@ exceptionArchivoConNoExistente:
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inquilinos
         If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(soperacion, vArchOrigenTxt, codInFromImuXML, resEntInquilinos) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is unchanged and the log is shown.
             ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
@@ -564,11 +564,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, 1, 2)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de inquilinos
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de inquilinos
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, 4, 3)
+            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only when a whole package is created.
             numHijos = numHijos + 1
             ArbolIM.ExpandAll()

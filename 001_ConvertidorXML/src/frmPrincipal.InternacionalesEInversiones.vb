@@ -203,7 +203,7 @@ Partial Class frmPrincipal
         If ArbolROII.Nodes.Count >= 1 AndAlso MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") <> MsgBoxResult.Ok Then Exit Sub
 
         ArbolROII.Nodes.Clear()
-        ArbolROII.Nodes.Add("idPadre", "Paquete de Operaciones Internacionales de " & CoParticipante & " para el periodo con corte " & fechaCorte.ToString("dd/MM/yyyy"), 5, 5)
+        ArbolROII.Nodes.Add("idPadre", "Paquete de Operaciones Internacionales de " & CoParticipante & " para el periodo con corte " & fechaCorte.ToString("dd/MM/yyyy"), icoPaquete, icoPaquete)
         ArbolROII.Nodes("idPadre").Expand()
         ArbolROII.SelectedNode = ArbolROII.Nodes("idPadre")
         numHijos = 1
@@ -264,10 +264,10 @@ Partial Class frmPrincipal
         ElseIf Not RolEntregaPaquete(CoRolParticipante, CShort(cntrlOperInter.coPaquete)) Then
             MsgBox("El Participante seleccionado (" & CoParticipante & ") no está destinado a entregar el paquete seleccionado (" & cntrlOperInter.coPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
         ElseIf ValidarArchivoROII(cntrlOperInter, ArchOrigenTxt.Text, ROII_chk_usar_excel.Checked) Then
-            With ArbolROII.Nodes(0).Nodes.Add("idPaquete_" & cntrlOperInter.coPaquete & "_" & CoParticipante, ROII_reguladoCmbo.Text, 1, 2).Nodes
-                .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & ROII_paqueteCmbo.Text, 4, 3)
-                .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & cntrlOperInter.cantidadLineas, 4, 3)
-                .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA & ArchOrigenTxt.Text, 4, 3)
+            With ArbolROII.Nodes(0).Nodes.Add("idPaquete_" & cntrlOperInter.coPaquete & "_" & CoParticipante, ROII_reguladoCmbo.Text, icoFolderFull, icoFolderOpen).Nodes
+                .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & ROII_paqueteCmbo.Text, icoFile, icoFileWritten)
+                .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: " & cntrlOperInter.cantidadLineas, icoFile, icoFileWritten)
+                .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             End With
             numHijos = numHijos + 1
             ArbolROII.ExpandAll()
@@ -442,7 +442,7 @@ Partial Class frmPrincipal
             ArbolIE.Nodes.Clear()
             ' Later inclusions find this root by the key "idPadre". The period text must contain a
             ' colon, or Split(...)(1) throws.
-            ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, 5, 5)
+            ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, icoPaquete, icoPaquete)
             ArbolIE.Nodes.Item("idPadre").Expand()
             ArbolIE.SelectedNode = ArbolIE.Nodes.Item("idPadre")
             numHijos = 1
@@ -461,7 +461,7 @@ Partial Class frmPrincipal
             TBPrincipal.Items.Item(1).Enabled = False
             If MsgBox("¿Desea eliminar el paquete que estaba editando?", MsgBoxStyle.OkCancel, "Nuevo Paquete") = MsgBoxResult.Ok Then
                 ArbolIE.Nodes.Clear()
-                ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, 5, 5)
+                ArbolIE.Nodes.Add("idPadre", "Inversiones de Empresas de " & ControlAdminXML.CoParticipante & " para el periodo" & Split(PeriodoIECombo.Text, ":")(1) & " del " & AnoIECombo.Text, icoPaquete, icoPaquete)
                 ArbolIE.Nodes.Item("idPadre").Expand()
                 ArbolIE.SelectedNode = ArbolIE.Nodes.Item("idPadre")
                 numHijos = 1
@@ -542,7 +542,7 @@ Partial Class frmPrincipal
 
                             ' Roles 4 and 5 need a capital requirement. Every other role passes
                             ' this check whatever the text box holds.
-                            If Not ((rolReg <> 4 And rolReg <> 5) Or ((rolReg = 4 Or rolReg = 5) And Trim(txtReqCapital.Text) <> "")) Then
+                            If Not ((rolReg <> RolRegulado.Puesto And rolReg <> RolRegulado.SAFI) Or ((rolReg = RolRegulado.Puesto Or rolReg = RolRegulado.SAFI) And Trim(txtReqCapital.Text) <> "")) Then
                                 MsgBox("Debe ingresar el Requerimiento de Capital de la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
                                 Exit Sub
                             End If
@@ -583,26 +583,26 @@ Partial Class frmPrincipal
 
                                         ' Images 1 and 2 are the normal and selected icons of an
                                         ' included file. Its detail nodes use 4 and 3.
-                                        ArbolIE.Nodes.Find("idPadre", True)(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2)
+                                        ArbolIE.Nodes.Find("idPadre", True)(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, icoFolderFull, icoFolderOpen)
 
                                         ' numHijos keeps the detail-node keys of different files
                                         ' apart. The first file gets "idInfo1Path", the second
                                         ' "idInfo2Path", and so on.
                                         ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Path",
                                                                                        "Ubicación: " & ArchOrigenTxt.Text,
-                                                                                       4, 3)
+                                                                                       icoFile, icoFileWritten)
 
                                         ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Lineas",
                                                                                        "Cantidad de Operaciones presentes en el archivo: " & CStr(NumOperaciones),
-                                                                                       4, 3)
+                                                                                       icoFile, icoFileWritten)
                                         ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "Paq",
                                                                                        "Paquete de información código " &
                                                                                        PaqueteIECombo.Text,
-                                                                                        4, 3)
-                                        If rolReg = 4 Or rolReg = 5 Then   'Fondo
+                                                                                        icoFile, icoFileWritten)
+                                        If rolReg = RolRegulado.Puesto Or rolReg = RolRegulado.SAFI Then   'Fondo
                                             ArbolIE.Nodes.Find(idNodoInv, True)(0).Nodes.Add("idInfo" & CStr(numHijos) & "ReqCap",
                                                                                            "Requerimiento de Capital: " & txtReqCapital.Text,
-                                                                                           4, 3)
+                                                                                           icoFile, icoFileWritten)
                                         End If
 
                                         numHijos = numHijos + 1
@@ -690,18 +690,18 @@ Partial Class frmPrincipal
             Dim rolReg As Short = ControlAdminXML.getRolRegulado(coRegulado)
             Dim coPaquete As Short = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
             Dim idNodoInv As String = "idPaquete_" & CStr(coPaquete) & "_" & coRegulado
-            If (rolReg = 4 Or rolReg = 5) And Trim(txtReqCapital.Text) = "" Then
+            If (rolReg = RolRegulado.Puesto Or rolReg = RolRegulado.SAFI) And Trim(txtReqCapital.Text) = "" Then
                 MsgBox("Debe ingresar el Requerimiento de Capital de la inversión.", MsgBoxStyle.Exclamation, "Advertencia")
             ElseIf Not ControlAdminXML.RolEntregaPaquete(rolReg, coPaquete) Then
                 MsgBox("El regulado seleccionado (" & coRegulado & ") no está destinado a entregar el paquete seleccionado (" & coPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
             ElseIf ArbolIE.Nodes.Find(idNodoInv, True).Length > 0 Then
                 MsgBox("Ya existe un nodo para el regulado seleccionado.", MsgBoxStyle.Exclamation, "Atención")
             Else
-                With ArbolIE.Nodes(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, 1, 2).Nodes
-                    .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA, 4, 3)
-                    .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: 0", 4, 3)
-                    .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & PaqueteIECombo.Text, 4, 3)
-                    If rolReg = 4 Or rolReg = 5 Then .Add("idInfo" & CStr(numHijos) & "ReqCap", DescNODO_REQCAPITAL & txtReqCapital.Text, 4, 3)
+                With ArbolIE.Nodes(0).Nodes.Add(idNodoInv, ProductosIECombo.Text, icoFolderFull, icoFolderOpen).Nodes
+                    .Add("idInfo" & CStr(numHijos) & "Path", DescNODORUTA, icoFile, icoFileWritten)
+                    .Add("idInfo" & CStr(numHijos) & "Lineas", "Cantidad de Operaciones presentes en el archivo: 0", icoFile, icoFileWritten)
+                    .Add("idInfo" & CStr(numHijos) & "Paq", DescNODOPAQUETE & PaqueteIECombo.Text, icoFile, icoFileWritten)
+                    If rolReg = RolRegulado.Puesto Or rolReg = RolRegulado.SAFI Then .Add("idInfo" & CStr(numHijos) & "ReqCap", DescNODO_REQCAPITAL & txtReqCapital.Text, icoFile, icoFileWritten)
                 End With
                 numHijos = numHijos + 1
                 txtReqCapital.Text = ""

@@ -31,7 +31,7 @@ Partial Friend Class frmPrincipal
 
                     ArbolAuxiliarCustodia.Nodes.Add(key:="idPadre",
                     text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & CStr(DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy")),
-                    imageIndex:=5, selectedImageIndex:=5)
+                    imageIndex:=icoPaquete, selectedImageIndex:=icoPaquete)
 
                     ArbolAuxiliarCustodia.Nodes("idPadre").Expand()
                     ArbolAuxiliarCustodia.SelectedNode = ArbolAuxiliarCustodia.Nodes("idPadre")
@@ -54,7 +54,7 @@ Partial Friend Class frmPrincipal
 
                 ArbolAuxiliarCustodia.Nodes.Add(key:="idPadre",
                        text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & CStr(DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy")),
-                       imageIndex:=5)
+                       imageIndex:=icoPaquete)
 
                 ArbolAuxiliarCustodia.Nodes("idPadre").Expand()
                 ArbolAuxiliarCustodia.SelectedNode = ArbolAuxiliarCustodia.Nodes("idPadre")
@@ -281,10 +281,10 @@ errConstruirSintaxisQuery:
 
         ' Builds a participant node under the root with three info children: package, operation
         ' count and source path.
-        ArbolPA.Nodes.Find(key:="idPadre", searchAllChildren:=True)(0).Nodes.Add(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, text:=ReguladoPACmbo.Text, imageIndex:=1, selectedImageIndex:=2)
-        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=4, selectedImageIndex:=3)
-        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Lineas", text:="Cantidad de Operaciones presentes en el archivo: " & CStr(numLineas), imageIndex:=4, selectedImageIndex:=3)
-        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Path", text:="Ubicación: " & ArchOrigenTxt.Text, imageIndex:=4, selectedImageIndex:=3)
+        ArbolPA.Nodes.Find(key:="idPadre", searchAllChildren:=True)(0).Nodes.Add(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, text:=ReguladoPACmbo.Text, imageIndex:=icoFolderFull, selectedImageIndex:=icoFolderOpen)
+        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
+        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Lineas", text:="Cantidad de Operaciones presentes en el archivo: " & CStr(numLineas), imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
+        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Path", text:="Ubicación: " & ArchOrigenTxt.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         ' Bumped after every addition to keep the info-node keys unique.
         numHijosPA = CShort(numHijosPA + 1)
         ArbolPA.ExpandAll()
@@ -487,10 +487,10 @@ errConstruirSintaxisQuery:
 
 errConstruirSintaxisQuery:
 
-        ArbolPA.Nodes.Find(key:="idPadre", searchAllChildren:=True)(0).Nodes.Add(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, text:=ReguladoPACmbo.Text, imageIndex:=1, selectedImageIndex:=2)
-        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=4, selectedImageIndex:=3)
+        ArbolPA.Nodes.Find(key:="idPadre", searchAllChildren:=True)(0).Nodes.Add(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, text:=ReguladoPACmbo.Text, imageIndex:=icoFolderFull, selectedImageIndex:=icoFolderOpen)
+        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         ' The "LineasX" suffix marks a zero-operation entry in place of the count and path nodes.
-        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "LineasX", text:="No hay información de Posiciones Abiertas que reportar.", imageIndex:=4, selectedImageIndex:=3)
+        ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "LineasX", text:="No hay información de Posiciones Abiertas que reportar.", imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         numHijosPA = CShort(numHijosPA + 1)
         Exit Sub
 
