@@ -357,27 +357,27 @@ Module ControlAdminXML
         ' The outer Try turns a failure to read the schema into False, and the inner one does the
         ' same for a failure to load or validate the document. True only when Validate finishes.
         Try
-1:          reader = New XmlTextReader(strSchema)
-2:          schemas = New XmlSchemaSet
-5:          schemas.Add("", reader)
+            reader = New XmlTextReader(strSchema)
+            schemas = New XmlSchemaSet
+            schemas.Add("", reader)
             reader.Close()
-6:          xmlDoc = New XmlDocument
+            xmlDoc = New XmlDocument
             Try
-7:              With xmlDoc
-8:                  .Schemas = schemas
-9:
-10:                 .Load(strArchivoXML)
+                With xmlDoc
+                    .Schemas = schemas
+
+                    .Load(strArchivoXML)
                     .Validate(Nothing)
                 End With
-14:             isValid = True
+                isValid = True
             Catch ex As Exception
-12:             isValid = False
+                isValid = False
             End Try
-15:         reader = Nothing
-16:         schemas = Nothing
-17:         xmlDoc = Nothing
+            reader = Nothing
+            schemas = Nothing
+            xmlDoc = Nothing
         Catch ex As Exception
-18:         isValid = False
+            isValid = False
         End Try
     End Function
 
@@ -432,19 +432,19 @@ Module ControlAdminXML
         Dim schemas As XmlSchemaSet
         Dim xmlDoc As XmlDocument
 
-1:      readerXML = New XmlTextReader(strSchema)
+        readerXML = New XmlTextReader(strSchema)
 
-2:      schemas = New XmlSchemaSet()
+        schemas = New XmlSchemaSet()
 
 
-5:      schemas.Add("", readerXML)
+        schemas.Add("", readerXML)
         readerXML.Close()
 
-6:      xmlDoc = New XmlDocument
+        xmlDoc = New XmlDocument
         Try
             With xmlDoc
-8:              .Schemas = schemas 'Asignar el esquema al documento
-10:             .Load(strArchivoXML)
+                .Schemas = schemas 'Asignar el esquema al documento
+                .Load(strArchivoXML)
                 .Validate(Nothing)
             End With
             ' An empty string means the document loaded and validated, and only
@@ -457,11 +457,11 @@ Module ControlAdminXML
             VerificarContraEsquema = ex.Message
         End Try
 
-15:     readerXML = Nothing
+        readerXML = Nothing
 
-16:     schemas = Nothing
+        schemas = Nothing
 
-17:     xmlDoc = Nothing
+        xmlDoc = Nothing
     End Function
 
     Public Function ActualizarConfiguracion(ByVal archivo As String, ByRef Desc As String, _
@@ -552,7 +552,6 @@ Module ControlAdminXML
     Function GetConfigKeysParaVersiones(ByVal key As String) As String
         Dim config As XmlDocument = New XmlDocument()
         config.Load(My.Application.Info.DirectoryPath + "\Conf\ConvertidorCarteras.config")
-        Dim xmlNodeDatos As List(Of String) = New List(Of String)
 
         ' The first dato whose key matches wins. A dato without a key attribute makes
         ' Attributes("key") Nothing, and the comparison throws.
@@ -1167,7 +1166,7 @@ Module ControlAdminXML
 
         ' The number of IM packages placed in the array, which is also the index of its first
         ' Nothing slot.
-        numerodePaquetesIM = CType(j, Int16)
+        numerodePaquetesIM = j
 
         Return nodeList
     End Function
@@ -1201,7 +1200,7 @@ Module ControlAdminXML
         xmlTarget = Nothing
         xmlItem = Nothing
 
-        numerodePaquetesIC = CType(j, Int16)
+        numerodePaquetesIC = j
         Return nodeList
     End Function
 
@@ -1229,7 +1228,7 @@ Module ControlAdminXML
         xmlTarget = Nothing
         xmlItem = Nothing
 
-        numerodePaquetesID = CType(j, Int16)
+        numerodePaquetesID = j
 
         Return nodeList
     End Function
@@ -1259,7 +1258,7 @@ Module ControlAdminXML
         xmlTarget = Nothing
         xmlItem = Nothing
 
-        numerodePaquetesPA = CType(j, Int16)
+        numerodePaquetesPA = j
 
         Return nodeList
     End Function
@@ -1288,7 +1287,7 @@ Module ControlAdminXML
         xmlTarget = Nothing
         xmlItem = Nothing
 
-        numerodePaquetesAC = CType(j, Int16)
+        numerodePaquetesAC = j
 
         Return nodeList
     End Function
@@ -1594,7 +1593,7 @@ Module ControlAdminXML
             ' in range because getInfoRegulados allocates 5001 slots.
             While tablaRegulados(pos) IsNot Nothing And pos < MaxProductos
                 existeParticipanteEnArchivoConfig = (existeParticipanteEnArchivoConfig Or EsRolParticipantePermitido(tablaRegulados(pos).CoRol))
-                pos = CType(pos + 1, Short)
+                pos = pos + 1
             End While
 
             If Not existeParticipanteEnArchivoConfig Then
@@ -1696,32 +1695,32 @@ Module ControlAdminXML
                 ' one kind reach a combo.
                 While tablaPaquetesCartera(pos) IsNot Nothing And pos < UBound(tablaPaquetesCartera)
 
-                    PaquetesCarteraCmbo.Items.Add(CType(tablaPaquetesCartera(pos).CoPaquete, String) & " : " & tablaPaquetesCartera(pos).DePaquete)
-                    pos = CType(pos + 1, Int16)
+                    PaquetesCarteraCmbo.Items.Add(tablaPaquetesCartera(pos).CoPaquete & " : " & tablaPaquetesCartera(pos).DePaquete)
+                    pos = pos + 1
                 End While
 
                 PaqueteIMCmbo.Items.Clear()
                 pos = 0
                 While tablaPaquetesIM(pos) IsNot Nothing And pos < UBound(tablaPaquetesIM)
 
-                    PaqueteIMCmbo.Items.Add(CType(tablaPaquetesIM(pos).CoPaquete, String) & " : " & tablaPaquetesIM(pos).DePaquete)
-                    pos = CType(pos + 1, Int16)
+                    PaqueteIMCmbo.Items.Add(tablaPaquetesIM(pos).CoPaquete & " : " & tablaPaquetesIM(pos).DePaquete)
+                    pos = pos + 1
                 End While
 
                 pos = 0
                 PaquetesDocCmbo.Items.Clear()
                 While tablaPaquetesDocumentales(pos) IsNot Nothing And pos < UBound(tablaPaquetesDocumentales)
 
-                    PaquetesDocCmbo.Items.Add(CType(tablaPaquetesDocumentales(pos).CoPaquete, String) & " : " & tablaPaquetesDocumentales(pos).DePaquete)
-                    pos = CType(pos + 1, Int16)
+                    PaquetesDocCmbo.Items.Add(tablaPaquetesDocumentales(pos).CoPaquete & " : " & tablaPaquetesDocumentales(pos).DePaquete)
+                    pos = pos + 1
                 End While
 
                 pos = 0
                 PaquetesPACmbo.Items.Clear()
                 While tablaPaquetesPA(pos) IsNot Nothing And pos < UBound(tablaPaquetesPA)
 
-                    PaquetesPACmbo.Items.Add(CType(tablaPaquetesPA(pos).CoPaquete, String) & " : " & tablaPaquetesPA(pos).DePaquete)
-                    pos = CType(pos + 1, Int16)
+                    PaquetesPACmbo.Items.Add(tablaPaquetesPA(pos).CoPaquete & " : " & tablaPaquetesPA(pos).DePaquete)
+                    pos = pos + 1
                 End While
 
                 If PaquetesDocCmbo.Text <> "" Then
@@ -1737,8 +1736,8 @@ Module ControlAdminXML
                 PaquetesAuxiliarCustodiaCmbo.Items.Clear()
                 While tablaPaquetesAuxiliarCustodia(pos) IsNot Nothing And pos < UBound(tablaPaquetesAuxiliarCustodia)
 
-                    PaquetesAuxiliarCustodiaCmbo.Items.Add(CType(tablaPaquetesAuxiliarCustodia(pos).CoPaquete, String) & " : " & tablaPaquetesAuxiliarCustodia(pos).DePaquete)
-                    pos = CType(pos + 1, Int16)
+                    PaquetesAuxiliarCustodiaCmbo.Items.Add(tablaPaquetesAuxiliarCustodia(pos).CoPaquete & " : " & tablaPaquetesAuxiliarCustodia(pos).DePaquete)
+                    pos = pos + 1
                 End While
 
                 ' The ROII tables load after the other combos. A missing ROII section gives an
@@ -1790,10 +1789,10 @@ Module ControlAdminXML
         While sPos < tablaFechasCorte.Length
             If tablaFechasCorte(sPos) IsNot Nothing Then
                 If coPaq = tablaFechasCorte(sPos).CoPaquete Then
-                    PeriodosCmbo.Items.Add(CType(tablaFechasCorte(sPos).NuPeriodo, String) & " : " & tablaFechasCorte(sPos).DePeriodo)
+                    PeriodosCmbo.Items.Add(tablaFechasCorte(sPos).NuPeriodo & " : " & tablaFechasCorte(sPos).DePeriodo)
                 End If
             End If
-            sPos = CType(sPos + 1, Int16)
+            sPos = sPos + 1
         End While
     End Sub
 
@@ -1808,12 +1807,12 @@ Module ControlAdminXML
                 If coPaq = tablaFechasCorte(sPos).CoPaquete Then
                     ' Value holds FeCorte, so the selected period's date can be read back through
                     ' late binding.
-                    PeriodosCmbo.Items.Add(New With {.Text = CType(tablaFechasCorte(sPos).NuPeriodo, String) & " : " & _
+                    PeriodosCmbo.Items.Add(New With {.Text = tablaFechasCorte(sPos).NuPeriodo & " : " & _
                                                              tablaFechasCorte(sPos).DePeriodo, _
                                                      .Value = tablaFechasCorte(sPos).FeCorte})
                 End If
             End If
-            sPos = CType(sPos + 1, Int16)
+            sPos = sPos + 1
         End While
     End Sub
 
@@ -1883,11 +1882,11 @@ Module ControlAdminXML
                             'Asigna el padre del inquilino (Inmueble)
                             tabInquilinos(inquilinoGeneralPos).inmueble = tabInmuebles(inmuebleGeneralPos)
                             'Suma el contador del dimensionamiento dinámico de los Inquilinos
-                            inquilinoGeneralPos = CType(inquilinoGeneralPos + 1, Short)
+                            inquilinoGeneralPos = inquilinoGeneralPos + 1
                         Next
                     End If
                     'Suma el contador del dimensionamiento dinámico de los Inmuebles
-                    inmuebleGeneralPos = CType(inmuebleGeneralPos + 1, Short)
+                    inmuebleGeneralPos = inmuebleGeneralPos + 1
 
                 Next
             End If
@@ -2003,7 +2002,7 @@ Module ControlAdminXML
                         ' Items are anonymous objects. DisplayMember "Text" and ValueMember
                         ' "Value", set at the end, make the combo show Text and keep the code in
                         ' Value.
-                        ComboACargar.Items.Add(New With {.Text = CType(Arreglo(pos).CoPaquete, String) & " : " & Arreglo(pos).DePaquete, _
+                        ComboACargar.Items.Add(New With {.Text = Arreglo(pos).CoPaquete & " : " & Arreglo(pos).DePaquete, _
                                                          .Value = Arreglo(pos).CoPaquete})
                         pos = pos + 1
                     End If
@@ -2013,7 +2012,7 @@ Module ControlAdminXML
                 Arreglo = getPeriodosIE(Lista, CoPaquete)
                 While pos < Arreglo.Length
                     If Not Arreglo(pos) Is Nothing Then
-                        ComboACargar.Items.Add(New With {.Text = CType(Arreglo(pos).NuPeriodo, String) & " : " & Arreglo(pos).DePeriodo, _
+                        ComboACargar.Items.Add(New With {.Text = Arreglo(pos).NuPeriodo & " : " & Arreglo(pos).DePeriodo, _
                                                          .Value = Arreglo(pos).FeCorte})
                     End If
                     pos = pos + 1
@@ -2034,7 +2033,7 @@ Module ControlAdminXML
                 Arreglo = getProductosIE(Lista, CoPaquete)
                 While pos < Arreglo.Length
                     If Not Arreglo(pos) Is Nothing Then
-                        ComboACargar.Items.Add(New With {.Text = CType(Arreglo(pos).CoRegulado, String) & " : " & Arreglo(pos).DeRegulado, _
+                        ComboACargar.Items.Add(New With {.Text = Arreglo(pos).CoRegulado & " : " & Arreglo(pos).DeRegulado, _
                                                          .Value = Arreglo(pos).CoRegulado})
                     End If
                     pos = pos + 1

@@ -675,7 +675,6 @@ Module ControlCarterasInmobiliarias
 
 
         listaInmuebles = "CODIGO_FONDO,NOMBRE_FONDO,CODIGO_INMUEBLE,NOMBRE_INMUEBLE," & vbCrLf & vbCrLf
-        listaInmuebles = listaInmuebles
 
         For j = 0 To UBound(ControlAdminXML.tablaInmuebles) - 1
             If ControlAdminXML.tablaInmuebles(j) IsNot Nothing Then
@@ -709,7 +708,6 @@ Module ControlCarterasInmobiliarias
 
 
         listaInmuebles = "CODIGO_FONDO" & vbTab & "NOMBRE_FONDO" & vbTab & "CODIGO_INMUEBLE" & vbTab & "NOMBRE_INMUEBLE" & vbCrLf & vbCrLf
-        listaInmuebles = listaInmuebles
 
         For j = 0 To UBound(ControlAdminXML.tablaInmuebles) - 1
             If ControlAdminXML.tablaInmuebles(j) IsNot Nothing Then

@@ -1,4 +1,3 @@
-Imports NORREVAN.Ingresadores.ValidacionesAC.Negocios
 Imports System.IO
 Imports System.Xml
 Imports OfficeOpenXml
@@ -717,7 +716,6 @@ Module ControlInversionesEmpresas
         Dim lText As XmlNode
         Dim lElement As XmlNode
 
-        inversionXML = New XmlDocument
         ' The header is built in its own XmlDocument, so it must be brought in with ImportNode
         ' before being appended to another document.
         laNode = inversionXML.CreateNode(XmlNodeType.Element, "ENCABEZADO", "")
@@ -815,10 +813,7 @@ Module ControlInversionesEmpresas
 
     Public Function GenerarReguladoXMLInversiones(ByRef CoReg As String, ByRef CoRol As Short, ByRef VeR As String, Optional ByRef ReqCap As String = "", Optional ByRef documento As XmlDocument = Nothing) As XmlNode
         Dim aNode As XmlNode
-        Dim aNodeRiesgo As XmlNode
-        Dim aNodeReqCapital As XmlNode
 
-        Dim inversionXML As New XmlDocument
         Dim regFinal As XmlDocument
         If (documento Is Nothing) Then
             regFinal = New XmlDocument
@@ -955,18 +950,14 @@ Module ControlInversionesEmpresas
     ''' <returns>El nuevo documento XmlDocument con los datos insertados.</returns>
     ''' <remarks></remarks>
     Public Function ProcesarArbolInversiones(ByRef nodos As System.Windows.Forms.TreeNodeCollection, ByRef inversionXML As XmlDocument, ByRef feInversion As Date) As String
-        Dim nodoSubP As XmlNode
         Dim ne As XmlNode
         Dim nodoRegulado As XmlNode
         Dim rutaArchIE As String
         Dim CoPaq As Short
-        Dim cantLinInv As Short
         Dim nPaqs As String
         Dim CoRegulado As String
         Dim detalle As String = String.Empty
-        Dim nodoRegTmpPaq As XmlNode
         Dim coRol As Short
-        Dim paqXml As New XmlDocument
         Dim paqInversion As EntidadPaqInversion = Nothing
         Dim ValorRiesgo As String
         Dim RCapital As String
@@ -986,7 +977,7 @@ Module ControlInversionesEmpresas
             ' line count after its first colon. Child 2 holds the value at risk, and child 3 the
             ' capital requirement for roles 4 and 5.
             If InStr(nodos(i).Name, "idPaquete") > 0 Then ''buscar los nodos de paquetes para procesar, siempre tendrán esa característica textual 
-                rutaArchIE = CStr(Mid(nodos(i).Nodes(0).Text, Len("Ubicación: ") + 1))
+                rutaArchIE = Mid(nodos(i).Nodes(0).Text, Len("Ubicación: ") + 1)
                 nPaqs = nodos(i).Nodes(1).Text.Split(":")(1).Trim
                 Dim res As Object
                 ' With a count of zero the file is not read and an empty package is written.
@@ -1024,7 +1015,7 @@ Module ControlInversionesEmpresas
                     finalNode.AppendChild(inversionXML.ImportNode(nodoRegulado, True))
                 Else
                     Dim errPaq As String = vbCrLf & "-----------------------------------------------------------------------------" & vbCrLf _
-                    & " Errores en operaciones de " & CStr(rutaArchIE) & vbCrLf
+                    & " Errores en operaciones de " & rutaArchIE & vbCrLf
                     detalle = detalle & errPaq
                     ControlBitacora.AdjuntarTextoBitacora("\ConvertidorXML.log", errPaq)
 

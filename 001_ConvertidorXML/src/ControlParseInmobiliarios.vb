@@ -1,4 +1,3 @@
-Imports NORREVAN.Ingresadores.Validaciones.AC
 ''' <summary>
 ''' Each parser reads one delimited line field by field. The order of the getNextToken calls is the
 ''' column layout, so reordering them maps values to the wrong fields.

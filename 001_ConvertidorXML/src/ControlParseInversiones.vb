@@ -124,22 +124,12 @@ Friend Module ControlParseInversiones
 	End Function
 
 	Sub parseArchivoCSV()
-		Dim ParsedLine As String
 		Dim coTipoTitulo As String
 		Dim coISIN As String
 		Dim nmEmisor As String
-		Dim nmInstrumento As String
-		Dim coMoneda As String
-		Dim feVencimiento As String
-		Dim moValorInversion As String
-		Dim moValorProductos As String
-		Dim coCuentaModelo As String
-		Dim coCuentaProductos As String
 
 		Dim reader As New TextFieldParser("D:\temp\InversionesEmpresas_1.csv")
-		Const delimiters As String = ","
 		Dim fields() As String
-		Dim AT() As String = String.Empty.Split(delimiters.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
 
 		reader.Delimiters = New String() {","}
 		reader.TextFieldType = FieldType.Delimited

@@ -155,10 +155,7 @@ Module ControlPosicionesAbiertas
     Public Function ProcesarArbolPAs(ByRef nodos As TreeNodeCollection, ByRef PAsXML As Xml.XmlDocument, ByRef CoPeriodicidad As Short, ByRef fechaReporte As Date) As String
 
         Dim idLote As Short
-        Dim varLote As String
 
-        Dim rutaArchivo As String
-        Dim archivoOK As Boolean
         Dim NumLineas As Short
 
         strReturnMessage = ""
@@ -169,7 +166,6 @@ Module ControlPosicionesAbiertas
         instruccionPaXML = PAsXML.CreateProcessingInstruction("xml", "version='1.0' encoding='ISO-8859-1'")
         PAsXML.AppendChild(instruccionPaXML)
 
-        Dim file As String
         Dim archivoTXT As String
 
         'Vaciar el contenido del TreeView y generar los archivos XML
@@ -562,19 +558,12 @@ Module ControlPosicionesAbiertas
 
         Dim estuvoOK As Boolean = True
 
-        'Contendrá el arreglo de carteras del archivo TXT de entrada
-        Dim carterasTXT As ColeccionPosAbiertasTexto
         Dim LineasArchivo As StreamReader
 
         Dim varDescripcion As String = ""
         Dim ArchivoOK As Boolean = True
 
         Dim numLinea As Short = 0
-
-        Dim valor As Long
-        Dim fileBinaryReader As IO.BinaryReader
-
-        Dim varLinea As String
 
         'Crear un archivo donde se almacenarán los resultados de la validación de archivos txt
         Try
@@ -728,7 +717,7 @@ Module ControlPosicionesAbiertas
     Public Function GenerarReporteXMLPA(ByRef carteraXML As Xml.XmlDocument, ByRef nombre As String) As String
 
         Dim nodos As Xml.XmlNodeList
-        Dim nodo, subnodoPaq, subnodo As Xml.XmlNode
+        Dim nodo, subnodoPaq As Xml.XmlNode
         Dim varEnts As String
         Dim numPaq As Short
 

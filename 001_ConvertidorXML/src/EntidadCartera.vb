@@ -1,6 +1,3 @@
-Imports NORREVAN.Ingresadores.ValidacionesAC.LogicaBase.BD
-Imports NORREVAN_ROII_Validaciones
-
 ''' <summary>
 ''' Typed row of the portfolio report. Date, Decimal and Short fields cannot hold Nothing, so each
 ''' IsXxxNull flag records whether the cell was empty; while a flag is True its field keeps the

@@ -1,5 +1,3 @@
-Imports ConvertidorXML.Validadores
-
 ''' <summary>
 ''' One open position with every value still as text, validated before conversion.
 ''' </summary>

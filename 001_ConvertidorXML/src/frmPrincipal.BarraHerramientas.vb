@@ -311,7 +311,6 @@ Err_iIncluirArchivo:
         Dim paquete As Int16
         Dim rolDelRegulado As Int16
         Dim coRegulado As String = String.Empty
-        Dim existe As Boolean
 
         Dim puedeIncluirAC As Boolean
         Dim coFechaInvalida As String = String.Empty

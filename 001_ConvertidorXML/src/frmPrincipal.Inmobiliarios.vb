@@ -1,5 +1,4 @@
 Imports NORREVAN.Ingresadores.ValidacionesAC
-Imports NORREVAN_ROII_Validaciones
 
 Partial Class frmPrincipal
     Inherits System.Windows.Forms.Form

@@ -520,7 +520,6 @@ Partial Class frmPrincipal
         Dim msgCartRep As String
         Dim rolReg As Short
         Dim NumOperaciones As Short = 4
-        Dim RutaGuardar As String
 
         Try
             If ArchOrigenTxt.Text = "" Then
@@ -642,9 +641,6 @@ Partial Class frmPrincipal
             Else
                 MsgBox("Debe crear un paquete antes de incluir archivos de inversiones.",
                        MsgBoxStyle.Exclamation, "Advertencia")
-            End If
-
-            If Tabs.SelectedIndex = 6 AndAlso IE_chk_usar_excel.Checked Then
             End If
 
         Catch ex As Exception

@@ -30,7 +30,7 @@ Partial Friend Class frmPrincipal
                     ArbolAuxiliarCustodia.Nodes.Clear()
 
                     ArbolAuxiliarCustodia.Nodes.Add(key:="idPadre",
-                    text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & CStr(DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy")),
+                    text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy"),
                     imageIndex:=icoPaquete, selectedImageIndex:=icoPaquete)
 
                     ArbolAuxiliarCustodia.Nodes("idPadre").Expand()
@@ -53,7 +53,7 @@ Partial Friend Class frmPrincipal
                 ArbolAuxiliarCustodia.Nodes.Clear()
 
                 ArbolAuxiliarCustodia.Nodes.Add(key:="idPadre",
-                       text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & CStr(DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy")),
+                       text:="Paquetes de Auxiliar de Custodia de " & ControlAdminXML.CoParticipante & " para el periodo con corte " & DTPFechaAuxiliarCustodia.Value.ToString("dd/MM/yyyy"),
                        imageIndex:=icoPaquete)
 
                 ArbolAuxiliarCustodia.Nodes("idPadre").Expand()
@@ -286,7 +286,7 @@ errConstruirSintaxisQuery:
         ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Lineas", text:="Cantidad de Operaciones presentes en el archivo: " & CStr(numLineas), imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Path", text:="Ubicación: " & ArchOrigenTxt.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         ' Bumped after every addition to keep the info-node keys unique.
-        numHijosPA = CShort(numHijosPA + 1)
+        numHijosPA = numHijosPA + 1
         ArbolPA.ExpandAll()
 
     End Sub
@@ -491,7 +491,7 @@ errConstruirSintaxisQuery:
         ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
         ' The "LineasX" suffix marks a zero-operation entry in place of the count and path nodes.
         ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "LineasX", text:="No hay información de Posiciones Abiertas que reportar.", imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
-        numHijosPA = CShort(numHijosPA + 1)
+        numHijosPA = numHijosPA + 1
         Exit Sub
 
     End Sub

@@ -3,7 +3,6 @@ Imports System.Xml
 Imports System.Xml.XPath
 Imports Microsoft.Win32
 Imports System.Text
-Imports ConvertidorXML.CustomizadorXML
 
 Partial Friend Class frmPrincipal
     Inherits System.Windows.Forms.Form
@@ -38,7 +37,7 @@ Partial Friend Class frmPrincipal
         ' period. For example, period 2000-06-30 with year 2024 gives 2024-06-30. A 29 February
         ' period combined with a non-leap year makes the Date constructor throw
         ' ArgumentOutOfRangeException.
-        Return New Date(CType(NuAnoProyectoIM, Integer), dtaux.Month, dtaux.Day)
+        Return New Date(NuAnoProyectoIM, dtaux.Month, dtaux.Day)
     End Function
 
 

@@ -1,11 +1,7 @@
 #Region "Referencias de l libreria"
 Imports System.Windows.Forms
 Imports OfficeOpenXml
-Imports NORREVAN_ROII_Validaciones
 #End Region
-
-Imports NORREVAN_ROII_Validaciones.OperacionesInternacionales
-Imports NORREVAN_ROII_Validaciones.Paquete_11_2_1
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmPrincipal
