@@ -2021,10 +2021,10 @@ Module ControlAdminXML
                 ' Lists the current year and up to five before it, newest first, stopping at the
                 ' first year not after 2024. Example: in 2027 the items are 2027, 2026 and 2025;
                 ' in 2024 the list is empty.
-                Dim sanitizerYear As Short = CShort(Year(Now))
+                Dim anoActual As Short = CShort(Year(Now))
                 For pos = 0 To 5
-                    If sanitizerYear - pos > 2024 Then
-                        ComboACargar.Items.Add(CType(sanitizerYear - pos, String))
+                    If anoActual - pos > 2024 Then
+                        ComboACargar.Items.Add(CType(anoActual - pos, String))
                     Else
                         Exit For
                     End If

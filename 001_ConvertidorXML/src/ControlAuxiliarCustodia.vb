@@ -782,7 +782,7 @@ Module ControlAuxiliarCustodia
     ''' </summary>
     Friend Function LeerPaqueteTXT(ByVal pRutaTXT As String, _
                                ByRef pBarraProgreso As ProgressBar) As Boolean
-        Dim Return_ As Boolean = True
+        Dim resultado As Boolean = True
         ' contenido del documento
         Dim numBytes As Long = 0
 
@@ -793,10 +793,10 @@ Module ControlAuxiliarCustodia
             Call ControlBitacora.CrearBitacoraTXTAuxiliarCustodia("\ConvertidorTXT.log", pRutaTXT)
         Catch ex As Exception
             MessageBox.Show("Imposible crear archivo del informe de resultados por privilegios insuficientes " & ex.Message)
-            Return_ = False
+            resultado = False
         End Try
 
-        If Return_ Then
+        If resultado Then
             Dim oArchTemp As System.IO.FileInfo
 
             ' Solo se revisan si se va a cargar un documento
@@ -831,19 +831,19 @@ Module ControlAuxiliarCustodia
 
                     Else
                         MessageBox.Show("El archivo seleccionado no es un archivo de texto (.txt).", "Error", MessageBoxButtons.OK)
-                        Return_ = False
+                        resultado = False
                     End If
                 Else
                     MessageBox.Show("No se pudo encontrar el archivo " & pRutaTXT, "Error", MessageBoxButtons.OK)
-                    Return_ = False
+                    resultado = False
                 End If
             Else
                 MessageBox.Show("El nombre del archivo es vacío o inválido.", "Error", MessageBoxButtons.OK)
-                Return_ = False
+                resultado = False
             End If
         End If
 
-        Return Return_
+        Return resultado
 
     End Function
 

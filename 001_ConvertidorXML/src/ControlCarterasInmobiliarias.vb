@@ -354,7 +354,7 @@ Module ControlCarterasInmobiliarias
     ''' it; both ends are inclusive. It is declared without a return type, so the result is an
     ''' Object holding a Boolean.
     ''' </summary>
-    Private Function validamos(valor As Date, fechaInicio As Date, Optional fechaFinal As DateTime? = Nothing)
+    Private Function fechaEnRango(valor As Date, fechaInicio As Date, Optional fechaFinal As DateTime? = Nothing)
         If fechaFinal Is Nothing Then
             Return valor >= fechaInicio
         Else
@@ -497,7 +497,7 @@ Module ControlCarterasInmobiliarias
                             ' impairment column; an earlier cut-off uses the older layout. The
                             ' parsed line's allowNulldeterioro then decides which fields are
                             ' mandatory and which book-value total applies.
-                            If validamos(fechaCortePeriodoAValidar, validacionDeterioro) Then
+                            If fechaEnRango(fechaCortePeriodoAValidar, validacionDeterioro) Then
                                 lineaEnTexto = ControlParseInmobiliarios.parseLineaInmuebleTextoConDeterioro(rl)
                             Else
                                 lineaEnTexto = ControlParseInmobiliarios.parseLineaInmuebleTexto(rl)
@@ -679,11 +679,11 @@ Module ControlCarterasInmobiliarias
         For j = 0 To UBound(ControlAdminXML.tablaInmuebles) - 1
             If ControlAdminXML.tablaInmuebles(j) IsNot Nothing Then
 
-                Dim code_fund As clsRegulado
-                code_fund = ControlAdminXML.tablaInmuebles(j).Regulado
+                Dim fondo As clsRegulado
+                fondo = ControlAdminXML.tablaInmuebles(j).Regulado
 
-                tupla = code_fund.CoRegulado & ","
-                tupla1 = code_fund.DeRegulado & ","
+                tupla = fondo.CoRegulado & ","
+                tupla1 = fondo.DeRegulado & ","
                 tupla2 = ControlAdminXML.tablaInmuebles(j).coInmueble & ","
                 tupla3 = ControlAdminXML.tablaInmuebles(j).DeInmueble & ","
                 listaInmuebles = listaInmuebles & tupla & tupla1 & tupla2 & tupla3 & vbCrLf & vbCrLf
@@ -712,11 +712,11 @@ Module ControlCarterasInmobiliarias
         For j = 0 To UBound(ControlAdminXML.tablaInmuebles) - 1
             If ControlAdminXML.tablaInmuebles(j) IsNot Nothing Then
 
-                Dim code_fund As clsRegulado
-                code_fund = ControlAdminXML.tablaInmuebles(j).Regulado
+                Dim fondo As clsRegulado
+                fondo = ControlAdminXML.tablaInmuebles(j).Regulado
 
-                tupla = code_fund.CoRegulado & vbTab
-                tupla1 = code_fund.DeRegulado & vbTab
+                tupla = fondo.CoRegulado & vbTab
+                tupla1 = fondo.DeRegulado & vbTab
                 tupla2 = ControlAdminXML.tablaInmuebles(j).coInmueble & vbTab
                 tupla3 = ControlAdminXML.tablaInmuebles(j).DeInmueble & vbTab
                 listaInmuebles = listaInmuebles & tupla & tupla1 & tupla2 & tupla3 & vbCrLf & vbCrLf
@@ -1452,7 +1452,7 @@ noValido:
         Dim nodo As TreeNode
         Dim codPaqueteInmuebles As Short
         Dim resultado As Boolean
-        Dim inmuebles_Inquilinos_Archivo_Paquetetext As String
+        Dim textoPaquete As String
         Dim NodoRegulado As XmlNode
         Dim NodoPaquete As XmlNode
         Dim paqInmuebles As EntidadPaqInmobiliario
@@ -1550,10 +1550,10 @@ noValido:
                     ' length of -1 raises. For example, "Paquete de información código 45: ..."
                     ' gives "45" once the label is cut, then 45. A non-numeric or out-of-range
                     ' code makes CShort raise. An empty one leaves codPaqueteInmuebles unchanged.
-                    inmuebles_Inquilinos_Archivo_Paquetetext = Trim(Mid(nodo.Text, 1, InStr(nodo.Text, ":") - 1))
-                    inmuebles_Inquilinos_Archivo_Paquetetext = Mid(inmuebles_Inquilinos_Archivo_Paquetetext, Len("Paquete de información código ") + 1)
-                    If Len(inmuebles_Inquilinos_Archivo_Paquetetext) > 0 Then
-                        codPaqueteInmuebles = CShort(inmuebles_Inquilinos_Archivo_Paquetetext)
+                    textoPaquete = Trim(Mid(nodo.Text, 1, InStr(nodo.Text, ":") - 1))
+                    textoPaquete = Mid(textoPaquete, Len("Paquete de información código ") + 1)
+                    If Len(textoPaquete) > 0 Then
+                        codPaqueteInmuebles = CShort(textoPaquete)
                     End If
                 End If
 

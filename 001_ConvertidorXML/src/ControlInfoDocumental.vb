@@ -278,17 +278,17 @@ Module ControlInfoDocumental
     ''' descripcion changes only when the file is rejected.
     ''' </summary>
     Public Function ValidarDocumento(ByVal rutaNombreArchivo As String, ByRef descripcion As String) As Boolean
-        Dim readed_binary_file As Short
+        Dim numArchivo As Short
         Dim largo As Integer
         Dim devol As Boolean
         devol = True
 
         ' FreeFile returns the next unused file number; it must be closed before the next FreeFile
         ' call reuses it.
-        readed_binary_file = FreeFile() ' OBTENER UN NUMERO DISPONIBLE PARA USARLO
-        FileOpen(readed_binary_file, rutaNombreArchivo, OpenMode.Binary, OpenAccess.Read)
+        numArchivo = FreeFile() ' OBTENER UN NUMERO DISPONIBLE PARA USARLO
+        FileOpen(numArchivo, rutaNombreArchivo, OpenMode.Binary, OpenAccess.Read)
         largo = FileLen(rutaNombreArchivo)
-        FileClose(readed_binary_file)
+        FileClose(numArchivo)
 
         If largo <= 0 Then
             descripcion = "No se permite incluir documentos con longitud de cero bytes."
@@ -309,11 +309,11 @@ Module ControlInfoDocumental
     Public Function ReadBinData(ByRef rutaNombreArchivo As String) As Byte()
         'Devuelve Binary Array sin limite de tamanho
         Dim datos() As Byte
-        Dim readed_binary_file As Short
+        Dim numArchivo As Short
         Dim largo As Integer       '   As Long
 
-        readed_binary_file = FreeFile() ' OBTENER UN NUMERO DISPONIBLE PARA USARLO
-        FileOpen(readed_binary_file, rutaNombreArchivo, OpenMode.Binary, OpenAccess.Read)
+        numArchivo = FreeFile() ' OBTENER UN NUMERO DISPONIBLE PARA USARLO
+        FileOpen(numArchivo, rutaNombreArchivo, OpenMode.Binary, OpenAccess.Read)
         largo = FileLen(rutaNombreArchivo) ' LEE CANTIDAD CARACTERES/BYTES
 
         ' An upper bound of largo - 1 gives exactly largo bytes, which FileGet fills from the
@@ -321,9 +321,9 @@ Module ControlInfoDocumental
         ReDim datos(largo - 1)
 
         ' METER EL ARCHIVO AL ARRAY DE BYTE
-        FileGet(readed_binary_file, datos)
+        FileGet(numArchivo, datos)
 
-        FileClose(readed_binary_file)
+        FileClose(numArchivo)
 
         Return datos
     End Function

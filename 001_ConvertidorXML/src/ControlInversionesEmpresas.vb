@@ -1031,13 +1031,13 @@ Module ControlInversionesEmpresas
 
     Public Function GenerarReporteXMLInversiones(ByRef inversionXML As XmlDocument, ByRef nombre As String) As String
         Dim res As String
-        Dim laista As String
+        Dim lista As String
         Dim i, j As Short
         Dim nodo As XmlNode
         Dim nodoPaq As XmlNode
 
         Dim listaNodos As XmlNodeList = inversionXML.DocumentElement.ChildNodes
-        laista = ""
+        lista = ""
         i = 0
         For Each nodo In listaNodos
             ' Only REGULADO children are counted, so the header is skipped. Each one is expected
@@ -1045,21 +1045,21 @@ Module ControlInversionesEmpresas
             ' are counted.
             If nodo.Name = "REGULADO" Then
                 i = i + 1
-                laista = laista & " - Regulado o Producto: " & nodo.ChildNodes.Item(0).ChildNodes.Item(0).InnerText & vbCrLf & vbCrLf
+                lista = lista & " - Regulado o Producto: " & nodo.ChildNodes.Item(0).ChildNodes.Item(0).InnerText & vbCrLf & vbCrLf
                 j = 0
                 For Each nodoPaq In nodo.ChildNodes.Item(nodo.ChildNodes.Count - 1).ChildNodes
                     If nodoPaq.Name = "CO_PAQUETE" Then
-                        laista = laista & "  Código de Paquete: " & nodoPaq.ChildNodes.Item(0).InnerText & vbCrLf
+                        lista = lista & "  Código de Paquete: " & nodoPaq.ChildNodes.Item(0).InnerText & vbCrLf
                     ElseIf nodoPaq.Name = "LINEA_INVERSION" Then
                         j = j + 1
                     End If
                 Next
-                laista = laista & "  Número de Inversiones presentes: " & j & vbCrLf & vbCrLf
+                lista = lista & "  Número de Inversiones presentes: " & j & vbCrLf & vbCrLf
             End If
         Next
         res = "Archivo: " & nombre & vbCrLf & vbCrLf
         res = res & "Número de archivos de inversiones exportadas: " & i & vbCrLf & vbCrLf
-        res = res & laista
+        res = res & lista
         Return res
     End Function
 #End Region

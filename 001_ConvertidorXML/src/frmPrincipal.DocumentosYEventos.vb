@@ -92,7 +92,7 @@ Partial Class frmPrincipal
     End Sub
     Private Sub iActualizarConf()
 
-        Dim ErrMessage0 As String = String.Empty
+        Dim ErrConf As String = String.Empty
 
         AbrirConfDlgOpen.FileName = ""
         AbrirConfDlgOpen.ShowDialog()
@@ -101,9 +101,9 @@ Partial Class frmPrincipal
 
             ' The combos are filled again from the new configuration. After a successful load
             ' every open package is discarded before the tabs are checked, because those packages
-            ' were built from the old entries. On failure ErrMessage0 is shown and the trees stay
+            ' were built from the old entries. On failure ErrConf is shown and the trees stay
             ' as they were.
-            If ActualizarConfiguracion(AbrirConfDlgOpen.FileName, ErrMessage0, ReguladoCmbo, ReguladoDocCmbo, PaqueteCmbo, PaqueteDocCmbo, PeriodoDocCmbo, FondosInmobiliariosCmbo, PaqueteIMCmbo _
+            If ActualizarConfiguracion(AbrirConfDlgOpen.FileName, ErrConf, ReguladoCmbo, ReguladoDocCmbo, PaqueteCmbo, PaqueteDocCmbo, PeriodoDocCmbo, FondosInmobiliariosCmbo, PaqueteIMCmbo _
            , PeriodoIMCmbo, ReguladoPACmbo, PaquetePACmbo, ReguladoAuxiliarCustodiaCmbo, PaqueteAuxiliarCustodiaCmbo, PaqueteIECombo, PeriodoIECombo, AnoIECombo, ProductosIECombo, Me) = True Then
                 ' Clears all six trees without asking for confirmation, unlike the iBorrarPaquete*
                 ' routines.
@@ -112,7 +112,7 @@ Partial Class frmPrincipal
                 MostrarNombreParticipante(DeParticipante)
                 MsgBox("El archivo de configuración ha sido actualizado.")
             Else
-                MsgBox(ErrMessage0)
+                MsgBox(ErrConf)
             End If
 
         End If
@@ -452,7 +452,7 @@ InsertaNodo:
 
         Dim xmlDoc As XmlDocument = New XmlDocument()
 
-        Dim excelPkgFilename As String = String.Empty
+        Dim NombreArch As String = String.Empty
 
         If DirDestinoTxt.Text = "" Then  'Detiene el flujo, el directorio destino no es valido
             MsgBox("Debe especificar un directorio destino.", MsgBoxStyle.Exclamation, "Atención")
@@ -470,27 +470,27 @@ InsertaNodo:
 
                     ' An empty string means success, and the XML to write is in xmlDoc. Any other
                     ' value is treated as an error, nothing is saved, and only the log is shown.
-                    MsgErr = ControlInfoDocumental.ProcesarArbol(DirDestinoTxt.Text, ArbolDocs.Nodes, xmlDoc, CoPeriodicidadProyectoDoc, NuPeriodoProyectoDoc, NuAnoProyectoDoc, excelPkgFilename)
+                    MsgErr = ControlInfoDocumental.ProcesarArbol(DirDestinoTxt.Text, ArbolDocs.Nodes, xmlDoc, CoPeriodicidadProyectoDoc, NuPeriodoProyectoDoc, NuAnoProyectoDoc, NombreArch)
 
                     ' Si no hubo error
                     If MsgErr = "" Then
                         ' Si ya existe, preguntar antes de sobreescribir
-                        If File.Exists(excelPkgFilename) Then
+                        If File.Exists(NombreArch) Then
                             If MsgBox("El archivo destino ya existe, ¿desea sobreescribirlo?", vbYesNo, "Atención") = MsgBoxResult.Yes Then
                                 ' The file is saved first, and then the log entry and report are
                                 ' written for that same path. The package is cleared last.
-                                xmlDoc.Save(excelPkgFilename)
-                                CrearBitacoraXMLDocumental("\ConvertidorXML.log", excelPkgFilename)
-                                AdjuntarTextoBitacora("\ConvertidorXML.log", GenerarReporteXMLDocumental(xmlDoc, excelPkgFilename))
+                                xmlDoc.Save(NombreArch)
+                                CrearBitacoraXMLDocumental("\ConvertidorXML.log", NombreArch)
+                                AdjuntarTextoBitacora("\ConvertidorXML.log", GenerarReporteXMLDocumental(xmlDoc, NombreArch))
                                 MostrarBitacora("\ConvertidorXML.log")
                                 ' iBorrarPaqueteDoc asks for confirmation again, so the user may
                                 ' keep the tree after a successful save.
                                 iBorrarPaqueteDoc()
                             End If
                         Else
-                            xmlDoc.Save(excelPkgFilename)
-                            CrearBitacoraXMLDocumental("\ConvertidorXML.log", excelPkgFilename)
-                            AdjuntarTextoBitacora("\ConvertidorXML.log", GenerarReporteXMLDocumental(xmlDoc, excelPkgFilename))
+                            xmlDoc.Save(NombreArch)
+                            CrearBitacoraXMLDocumental("\ConvertidorXML.log", NombreArch)
+                            AdjuntarTextoBitacora("\ConvertidorXML.log", GenerarReporteXMLDocumental(xmlDoc, NombreArch))
                             MostrarBitacora("\ConvertidorXML.log")
                             iBorrarPaqueteDoc()
                         End If

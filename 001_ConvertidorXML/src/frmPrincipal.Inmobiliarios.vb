@@ -27,7 +27,7 @@ Partial Class frmPrincipal
         End If
 
         Dim idInfoPaq As String
-        Dim soperacion As String = String.Empty
+        Dim coRegulado As String = String.Empty
         Dim vIdPeriodicidadIngresada, intIdRolRegulado As Int16
 
         Dim intIdPaquete As Int16
@@ -49,10 +49,10 @@ Partial Class frmPrincipal
                     If FondosInmobiliariosCmbo.Text <> "" Then
                         ' Example: "224: Fondo X" gives "224", so the keys become "idPaquete224",
                         ' "idInfo224Paq" and "idInfo224Morosidad".
-                        soperacion = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
+                        coRegulado = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
                     End If
                     'Si si hay paquete (idPaquete + idInfoPaq) y existe la información genérica del proyecto, o la información genérica se está incluyendo con este paquete
-                    idInfoPaq = "idInfo" & soperacion & "Paq"
+                    idInfoPaq = "idInfo" & coRegulado & "Paq"
                     ' Or evaluates both sides, so hasIMNode runs even when a package is selected
                     ' in the combo.
                     If hasIMNode(idInfoPaq) Or PaqueteIMCmbo.Text <> "" Then
@@ -61,7 +61,7 @@ Partial Class frmPrincipal
                             'Se obtiene el id del paquete de estado
                             intIdPaquete = Split(PaqueteIMCmbo.Text, ":")(0)
                             'se obtiene el Id de Rol Regulado
-                            intIdRolRegulado = ControlAdminXML.getRolRegulado(soperacion)
+                            intIdRolRegulado = ControlAdminXML.getRolRegulado(coRegulado)
                             'se obtiene la periodicidad del paquete que se quiere ingresar
                             vIdPeriodicidadIngresada = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
 
@@ -81,7 +81,7 @@ Partial Class frmPrincipal
                                 If (ControlAdminXML.RolEntregaPaquete(intIdRolRegulado, intIdPaquete)) Then
 
                                     '******************** INICIO Define si hace falta una insercion
-                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & soperacion).Index >= 0 Then
+                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & coRegulado).Index >= 0 Then
                                         'Pregunta por sobreescritura del archivo
                                         On Error GoTo exceptionArchivoConNoExistente
                                         ' The handler was switched just above, so from here a
@@ -89,13 +89,13 @@ Partial Class frmPrincipal
                                         ' delinquency node yet. Nodes.Find returns an empty array
                                         ' then, and indexing it raises the error that leads to the
                                         ' add.
-                                        If ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Find("idInfo" & soperacion & "Morosidad", True)(0).Index >= 0 Then
+                                        If ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Find("idInfo" & coRegulado & "Morosidad", True)(0).Index >= 0 Then
                                             MsgBox("Ya existe un archivo de Morosidad para la SAFI o Fondo seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                                         End If
                                     End If
                                     '******************** FIN Define si hace falta una insercion
                                 Else
-                                    MsgBox("El Participante/Producto seleccionado (" & Trim(soperacion) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+                                    MsgBox("El Participante/Producto seleccionado (" & Trim(coRegulado) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
                                 End If
                             End If
                         Else
@@ -121,12 +121,12 @@ exceptionArchivoConNoExistente:
         ' validator.
         Dim vFechaCorteAnt As Date = getFechaCorteCorrectaIMSeleccionada()
         Dim vArchOrigenTxt As String = ArchOrigenTxt.Text
-        Dim codInFromMorosidadXML As Int16
+        Dim cantLineas As Int16
         Dim resEntMorosidad As EntidadPaqMorosidad = Nothing
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de morosidad
-        If ControlCarterasInmobiliarias.ValidarArchivoMorosidad(vFechaCorteAnt, soperacion, vArchOrigenTxt, codInFromMorosidadXML, resEntMorosidad) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoMorosidad(vFechaCorteAnt, coRegulado, vArchOrigenTxt, cantLineas, resEntMorosidad) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is left unchanged and the conversion log is shown
             ' instead.
@@ -144,11 +144,11 @@ exceptionArchivoConExistente:
         ' the node label.
         Dim vArchOrigenTxtNuevo As String = ArchOrigenTxt.Text
         ' Declared in the handler above, whose Dim lines do not run on this path, so it is reset
-        ' explicitly. codInFromMorosidadXML keeps its default of zero here.
+        ' explicitly. cantLineas keeps its default of zero here.
         resEntMorosidad = Nothing
         ' Nothing is added unless the file passes validation, so a package is never created
         ' without its file.
-        If ControlCarterasInmobiliarias.ValidarArchivoMorosidad(vFechaCorteNueva, soperacion, vArchOrigenTxtNuevo, codInFromMorosidadXML, resEntMorosidad) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoMorosidad(vFechaCorteNueva, coRegulado, vArchOrigenTxtNuevo, cantLineas, resEntMorosidad) Then
             'Si es el primer archivo que se agrega, tomar el id de periodicidad para el paquete de carteras que se está creando
             If ArbolIM.Nodes.Count = 1 Then
                 ' Root count of one means only the root exists. This first package then fixes the
@@ -158,11 +158,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & coRegulado, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de morosidad
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de morosidad
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Morosidad", "Ubicación Archivo Morosidad: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only here, when a whole package is created, not when a file joins an
             ' existing package.
             numHijos = numHijos + 1
@@ -180,7 +180,7 @@ exceptionArchivoConExistente:
     ''' </summary>
     Private Sub iIncluirArchivoMOROSIDADVacio()
         Dim idInfoPaq As String
-        Dim soperacion As String = String.Empty
+        Dim coRegulado As String = String.Empty
         Dim vIdPeriodicidadIngresada, intIdRolRegulado As Int16
 
         Dim intIdPaquete As Int16
@@ -196,10 +196,10 @@ exceptionArchivoConExistente:
                 If FondosInmobiliariosCmbo.Text <> "" Then
                     ' Same "code: name" split as the file routines. Here no text-box path is
                     ' required, and there is no cut-off date gate.
-                    soperacion = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
+                    coRegulado = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
                 End If
                 'Si si hay paquete (idPaquete + idInfoPaq) y existe la información genérica del proyecto, o la información genérica se está incluyendo con este paquete
-                idInfoPaq = "idInfo" & soperacion & "Paq"
+                idInfoPaq = "idInfo" & coRegulado & "Paq"
                 ' Or evaluates both sides, so hasIMNode runs even when a package is selected in
                 ' the combo.
                 If hasIMNode(idInfoPaq) Or PaqueteIMCmbo.Text <> "" Then
@@ -208,7 +208,7 @@ exceptionArchivoConExistente:
                         'Se obtiene el id del paquete de estado
                         intIdPaquete = Split(PaqueteIMCmbo.Text, ":")(0)
                         'se obtiene el Id de Rol Regulado
-                        intIdRolRegulado = ControlAdminXML.getRolRegulado(soperacion)
+                        intIdRolRegulado = ControlAdminXML.getRolRegulado(coRegulado)
                         'se obtiene la periodicidad del paquete que se quiere ingresar
                         vIdPeriodicidadIngresada = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
 
@@ -228,18 +228,18 @@ exceptionArchivoConExistente:
                             If (ControlAdminXML.RolEntregaPaquete(intIdRolRegulado, intIdPaquete)) Then
 
                                 '******************** INICIO Define si hace falta una insercion
-                                If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & soperacion).Index >= 0 Then
+                                If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & coRegulado).Index >= 0 Then
                                     'Pregunta por sobreescritura del archivo
                                     On Error GoTo exceptionArchivoConNoExistente
                                     ' A missing delinquency node makes the indexing raise, which
                                     ' leads to adding the declaration under the existing package.
-                                    If ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Find("idInfo" & soperacion & "Morosidad", True)(0).Index >= 0 Then
+                                    If ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Find("idInfo" & coRegulado & "Morosidad", True)(0).Index >= 0 Then
                                         MsgBox("Ya existe un archivo de Morosidad para la SAFI o Fondo seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                                     End If
                                 End If
                                 '******************** FIN Define si hace falta una insercion
                             Else
-                                MsgBox("El Participante/Producto seleccionado (" & Trim(soperacion) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+                                MsgBox("El Participante/Producto seleccionado (" & Trim(coRegulado) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
                             End If
                         End If
                     Else
@@ -258,7 +258,7 @@ exceptionArchivoConExistente:
 ' The declaration has no file to validate, so it is added directly.
 exceptionArchivoConNoExistente:
         'Agrega la info al proyecto
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
+        ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
         ' Stops here so this path does not fall into the package-creation handler.
         Exit Sub
 
@@ -274,11 +274,11 @@ exceptionArchivoConExistente:
             ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
         End If
         'Se agrega el código de paquete de información para la información de cartera
-        ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
+        ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & coRegulado, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
         'Se agrega con un nodo ya reconocido como paquete de información para el archivo de morosidad
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
+        ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
         'Se agrega con un nodo ya reconocido como archivos de morosidad
-        ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
+        ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Morosidad", "Se declara que no hay Morosidad en el período", icoFile, icoFileWritten)
         ' Counted only when a whole package is created.
         numHijos = numHijos + 1
         ArbolIM.ExpandAll()
@@ -292,7 +292,7 @@ exceptionArchivoConExistente:
     ''' </summary>
     Private Sub iIncluirArchivoINMUEBLE()
         Dim idInfoPaq As String
-        Dim soperacion As String = String.Empty
+        Dim coRegulado As String = String.Empty
         Dim vIdPeriodicidadIngresada, intIdRolRegulado As Int16
         Dim intIdPaquete As Int16
         Dim pasaValidacion As Boolean = True
@@ -310,10 +310,10 @@ exceptionArchivoConExistente:
                     If FondosInmobiliariosCmbo.Text <> "" Then
                         ' Example: "224: Fondo X" gives "224", so the file node key is
                         ' "idInfo224Inmuebles".
-                        soperacion = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
+                        coRegulado = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
                     End If
                     'Si si hay paquete (idPaquete + idInfoPaq) y existe la información genérica del proyecto, o la información genérica se está incluyendo con este paquete
-                    idInfoPaq = "idInfo" & soperacion & "Paq"
+                    idInfoPaq = "idInfo" & coRegulado & "Paq"
                     ' Or evaluates both sides, so hasIMNode runs even when a package is selected
                     ' in the combo.
                     If hasIMNode(idInfoPaq) Or PaqueteIMCmbo.Text <> "" Then
@@ -322,7 +322,7 @@ exceptionArchivoConExistente:
                             'Se obtiene el id del paquete de estado
                             intIdPaquete = Split(PaqueteIMCmbo.Text, ":")(0)
                             'se obtiene el Id de Rol Regulado
-                            intIdRolRegulado = ControlAdminXML.getRolRegulado(soperacion)
+                            intIdRolRegulado = ControlAdminXML.getRolRegulado(coRegulado)
                             'se obtiene la periodicidad del paquete que se quiere ingresar
                             vIdPeriodicidadIngresada = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
 
@@ -342,19 +342,19 @@ exceptionArchivoConExistente:
                                 If (ControlAdminXML.RolEntregaPaquete(intIdRolRegulado, intIdPaquete)) Then
 
                                     '******************** INICIO Define si hace falta una insercion
-                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & soperacion).Index >= 0 Then
+                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & coRegulado).Index >= 0 Then
                                         'Pregunta por sobreescritura del archivo
                                         On Error GoTo exceptionArchivoConNoExistente
                                         ' A missing property node makes the indexing raise, which
                                         ' leads to validating and adding the file to the existing
                                         ' package.
-                                        If ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Find("idInfo" & soperacion & "Inmuebles", True)(0).Index >= 0 Then
+                                        If ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Find("idInfo" & coRegulado & "Inmuebles", True)(0).Index >= 0 Then
                                             MsgBox("Ya existe un archivo de Inmuebles para la SAFI o Fondo seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                                         End If
                                     End If
                                     '******************** FIN Define si hace falta una insercion
                                 Else
-                                    MsgBox("El Participante/Producto seleccionado (" & Trim(soperacion) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+                                    MsgBox("El Participante/Producto seleccionado (" & Trim(coRegulado) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
                                 End If
                             End If
                         Else
@@ -378,12 +378,12 @@ exceptionArchivoConExistente:
 exceptionArchivoConNoExistente:
         Dim vFechaCorteAnt As Date = getFechaCorteCorrectaIMSeleccionada()
         Dim vArchOrigenTxt As String = ArchOrigenTxt.Text
-        Dim codInFromImuXML As Int16
+        Dim cantLineas As Int16
         Dim resEntInmuebles As EntidadPaqInmobiliario = Nothing
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inmuebles
-        If ControlCarterasInmobiliarias.ValidarArchivoInmuebles(vFechaCorteAnt, soperacion, vArchOrigenTxt, codInFromImuXML, resEntInmuebles) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoInmuebles(vFechaCorteAnt, coRegulado, vArchOrigenTxt, cantLineas, resEntInmuebles) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is unchanged and the log is shown.
             ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
@@ -401,7 +401,7 @@ exceptionArchivoConExistente:
         ' here.
         resEntInmuebles = Nothing
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inmuebles
-        If ControlCarterasInmobiliarias.ValidarArchivoInmuebles(vFechaCorte, soperacion, vArchOrigenTxtNuevo, codInFromImuXML, resEntInmuebles) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoInmuebles(vFechaCorte, coRegulado, vArchOrigenTxtNuevo, cantLineas, resEntInmuebles) Then
             'Si es el primer archivo que se agrega, tomar el id de periodicidad para el paquete de carteras que se está creando
             If ArbolIM.Nodes.Count = 1 Then
                 ' Root count of one means only the root exists, so this first package fixes the
@@ -411,11 +411,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & coRegulado, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de inmuebles
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de inmuebles
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Inmuebles", "Ubicación Archivo Inmuebles: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only when a whole package is created.
             numHijos = numHijos + 1
             ArbolIM.ExpandAll()
@@ -448,7 +448,7 @@ exceptionElsePart:
     ''' </summary>
     Private Sub iIncluirArchivoINQUILINO()
         Dim idInfoPaq As String
-        Dim soperacion As String = String.Empty
+        Dim coRegulado As String = String.Empty
         Dim vIdPeriodicidadIngresada, intIdRolRegulado As Int16
         Dim intIdPaquete As Int16
         Dim pasaValidacion As Boolean = True
@@ -466,10 +466,10 @@ exceptionElsePart:
                     If FondosInmobiliariosCmbo.Text <> "" Then
                         ' Example: "224: Fondo X" gives "224", so the file node key is
                         ' "idInfo224Inquilinos".
-                        soperacion = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
+                        coRegulado = Trim(Mid(FondosInmobiliariosCmbo.Text, 1, InStr(FondosInmobiliariosCmbo.Text, ":") - 1))
                     End If
                     'Si si hay paquete (idPaquete + idInfoPaq) y existe la información genérica del proyecto, o la información genérica se está incluyendo con este paquete
-                    idInfoPaq = "idInfo" & soperacion & "Paq"
+                    idInfoPaq = "idInfo" & coRegulado & "Paq"
                     ' Or evaluates both sides, so hasIMNode runs even when a package is selected
                     ' in the combo.
                     If hasIMNode(idInfoPaq) Or PaqueteIMCmbo.Text <> "" Then
@@ -478,7 +478,7 @@ exceptionElsePart:
                             'Se obtiene el id del paquete de estado
                             intIdPaquete = Split(PaqueteIMCmbo.Text, ":")(0)
                             'se obtiene el Id de Rol Regulado
-                            intIdRolRegulado = ControlAdminXML.getRolRegulado(soperacion)
+                            intIdRolRegulado = ControlAdminXML.getRolRegulado(coRegulado)
                             'se obtiene la periodicidad del paquete que se quiere ingresar
                             vIdPeriodicidadIngresada = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
 
@@ -498,19 +498,19 @@ exceptionElsePart:
                                 If ControlAdminXML.RolEntregaPaquete(intIdRolRegulado, intIdPaquete) Then
 
                                     '******************** INICIO Define si hace falta una insercion
-                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & soperacion).Index >= 0 Then
+                                    If ArbolIM.Nodes.Item(0).Nodes.Item("idPaquete" & coRegulado).Index >= 0 Then
                                         'Pregunta por sobreescritura del archivo
                                         On Error GoTo exceptionArchivoConNoExistente
                                         ' A missing tenant node makes the indexing raise, which
                                         ' leads to validating and adding the file to the existing
                                         ' package.
-                                        If ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Find("idInfo" & soperacion & "Inquilinos", True)(0).Index >= 0 Then
+                                        If ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Find("idInfo" & coRegulado & "Inquilinos", True)(0).Index >= 0 Then
                                             MsgBox("Ya existe un archivo de Inquilinos para la SAFI o Fondo seleccionado.", MsgBoxStyle.Exclamation, "Atención")
                                         End If
                                     End If
                                     '******************** FIN Define si hace falta una insercion
                                 Else
-                                    MsgBox("El Participante/Producto seleccionado (" & Trim(soperacion) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
+                                    MsgBox("El Participante/Producto seleccionado (" & Trim(coRegulado) & ") no está destinado a entregar el paquete seleccionado (" & intIdPaquete & ").", MsgBoxStyle.Exclamation, "Advertencia")
                                 End If
                             End If
                         Else
@@ -532,12 +532,12 @@ exceptionElsePart:
 ' Package exists without a tenant file, so only the file node is added, and only after validation.
 exceptionArchivoConNoExistente:
         Dim vArchOrigenTxt As String = ArchOrigenTxt.Text
-        Dim codInFromImuXML As Int16
+        Dim cantLineas As Int16
         Dim resEntInquilinos As EntidadPaqInquilinos = Nothing
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inquilinos
-        If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(soperacion, vArchOrigenTxt, codInFromImuXML, resEntInquilinos) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(coRegulado, vArchOrigenTxt, cantLineas, resEntInquilinos) Then
             'Agrega el archivo al proyecto
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
         Else
             ' On failed validation the tree is unchanged and the log is shown.
             ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
@@ -553,7 +553,7 @@ exceptionArchivoConExistente:
         ' here.
         resEntInquilinos = Nothing
         'Valida la estructura, tipos de datos y compatibilidad entre códigos del XML y del archivo de texto del archivo de inquilinos
-        If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(soperacion, vArchOrigenTxtNuevo, codInFromImuXML, resEntInquilinos) Then
+        If ControlCarterasInmobiliarias.ValidarArchivoInquilinos(coRegulado, vArchOrigenTxtNuevo, cantLineas, resEntInquilinos) Then
             'Si es el primer archivo que se agrega, tomar el id de periodicidad para el paquete de carteras que se está creando
             If ArbolIM.Nodes.Item(0).Nodes.Count = 0 Then
                 ' The root has no package yet. Periodicity is read from the package selected in
@@ -563,11 +563,11 @@ exceptionArchivoConExistente:
                 ControlCarterasInmobiliarias.CoPeriodicidadProyectoIM = ControlAdminXML.getPeriodicidadXPaqueteIM(intIdPaquete)
             End If
             'Se agrega el código de paquete de información para la información de cartera
-            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & soperacion, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
+            ArbolIM.Nodes.Find("idPadre", True)(0).Nodes.Add("idPaquete" & coRegulado, FondosInmobiliariosCmbo.Text, icoFolderFull, icoFolderOpen)
             'Se agrega con un nodo ya reconocido como paquete de información para el archivo de inquilinos
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Paq", "Paquete de información código " & PaqueteIMCmbo.Text, icoFile, icoFileWritten)
             'Se agrega con un nodo ya reconocido como archivos de inquilinos
-            ArbolIM.Nodes.Find("idPaquete" & soperacion, True)(0).Nodes.Add("idInfo" & soperacion & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
+            ArbolIM.Nodes.Find("idPaquete" & coRegulado, True)(0).Nodes.Add("idInfo" & coRegulado & "Inquilinos", "Ubicación Archivo Inquilino: " & ArchOrigenTxt.Text, icoFile, icoFileWritten)
             ' Counted only when a whole package is created.
             numHijos = numHijos + 1
             ArbolIM.ExpandAll()

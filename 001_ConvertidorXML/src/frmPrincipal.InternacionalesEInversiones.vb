@@ -437,7 +437,7 @@ Partial Class frmPrincipal
             Exit Sub
         End If
 
-        Dim codigoDePeriocidad As Short
+        Dim coPaquete As Short
         If ArbolIE.Nodes.Count = 0 Then
             ArbolIE.Nodes.Clear()
             ' Later inclusions find this root by the key "idPadre". The period text must contain a
@@ -452,8 +452,8 @@ Partial Class frmPrincipal
             AnoIECombo.Enabled = False
             ' Combo texts take the form "code:description". The numeric code before the colon is
             ' converted to Short, and a non-numeric prefix throws.
-            codigoDePeriocidad = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
+            coPaquete = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(coPaquete)
             ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
             ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
             TBPrincipal.Items.Item(1).Enabled = False
@@ -468,8 +468,8 @@ Partial Class frmPrincipal
                 PeriodoIECombo.Enabled = False
                 AnoIECombo.Enabled = False
 
-                codigoDePeriocidad = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-                ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(codigoDePeriocidad)
+                coPaquete = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(coPaquete)
                 ControlInversionesEmpresas.NuPeriodoIE = CType(Split(PeriodoIECombo.Text, ":")(0), Short)
                 ControlInversionesEmpresas.NuAnoIE = AnoIECombo.Text
                 TBPrincipal.Items.Item(1).Enabled = False
@@ -516,8 +516,8 @@ Partial Class frmPrincipal
     Private Sub incluirArchivoIE()
 
         Dim renVal As Boolean = True
-        Dim silaCed As Short
-        Dim msgCartRep As String
+        Dim coPaquete As Short
+        Dim coRegulado As String
         Dim rolReg As Short
         Dim NumOperaciones As Short = 4
 
@@ -536,8 +536,8 @@ Partial Class frmPrincipal
                             ' 123 : Fondo" gives "123". Text without a colon makes InStr return 0,
                             ' Mid gets a length of -1 and throws, and the outer handler reports
                             ' it.
-                            msgCartRep = Trim(Mid(ProductosIECombo.Text, 1, InStr(ProductosIECombo.Text, ":") - 1))
-                            rolReg = ControlAdminXML.getRolRegulado(msgCartRep)
+                            coRegulado = Trim(Mid(ProductosIECombo.Text, 1, InStr(ProductosIECombo.Text, ":") - 1))
+                            rolReg = ControlAdminXML.getRolRegulado(coRegulado)
 
                             ' Roles 4 and 5 need a capital requirement. Every other role passes
                             ' this check whatever the text box holds.
@@ -546,12 +546,12 @@ Partial Class frmPrincipal
                                 Exit Sub
                             End If
 
-                            silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-                            Dim Periocidad As Short = ControlAdminXML.getPeriodicidadXPaqueteIE(silaCed)
+                            coPaquete = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                            Dim periodicidad As Short = ControlAdminXML.getPeriodicidadXPaqueteIE(coPaquete)
                             ' A value of 0 means no project periodicity has been recorded yet.
                             ' Otherwise the chosen package must have the same periodicity.
                             If ControlInversionesEmpresas.CoPeriodicidadIE > 0 Then
-                                If ControlInversionesEmpresas.CoPeriodicidadIE <> Periocidad Then
+                                If ControlInversionesEmpresas.CoPeriodicidadIE <> periodicidad Then
                                     MsgBox("El paquete que desea agregar posee " &
                                            "periodicidad diferente a los paquetes incluidos en el proyecto." & vbCrLf &
                                            "Por favor, seleccione otro paquete.")
@@ -559,13 +559,13 @@ Partial Class frmPrincipal
                                 End If
                             End If
                             If renVal Then
-                                If ControlAdminXML.RolEntregaPaquete(rolReg, silaCed) Then
+                                If ControlAdminXML.RolEntregaPaquete(rolReg, coPaquete) Then
                                     If ControlInversionesEmpresas.validarArchivoIE(ArchOrigenTxt.Text,
                                                                                    ControlAdminXML.FechaDeInversion,
                                                                                    Nothing, NumOperaciones) Then
 
                                         ' agrega el elemento inversion proyecto al arbol.
-                                        Dim idNodoInv As String = "idPaquete_" & CStr(silaCed) & "_" & msgCartRep
+                                        Dim idNodoInv As String = "idPaquete_" & CStr(coPaquete) & "_" & coRegulado
                                         ' The key joins the package code and the regulated code,
                                         ' so package 12 for regulated "123" gives
                                         ' "idPaquete_12_123". Each pair may appear only once in
@@ -576,8 +576,8 @@ Partial Class frmPrincipal
                                         End If
 
                                         If ArbolIE.Nodes.Count = 1 Then ' si es la primera inversión agregada al proyecto solamente
-                                            silaCed = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
-                                            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(silaCed)
+                                            coPaquete = CType(Split(PaqueteIECombo.Text, ":")(0), Short)
+                                            ControlInversionesEmpresas.CoPeriodicidadIE = ControlAdminXML.getPeriodicidadXPaqueteIE(coPaquete)
                                         End If
 
                                         ' Images 1 and 2 are the normal and selected icons of an
@@ -616,8 +616,8 @@ Partial Class frmPrincipal
                                         ControlBitacora.MostrarBitacora("\ConvertidorTXT.log")
                                     End If
                                 Else
-                                    MsgBox("El regulado seleccionado (" & Trim(msgCartRep) & ") " &
-                                           "no está destinado a entregar el paquete seleccionado (" & silaCed & ").",
+                                    MsgBox("El regulado seleccionado (" & Trim(coRegulado) & ") " &
+                                           "no está destinado a entregar el paquete seleccionado (" & coPaquete & ").",
                                            MsgBoxStyle.Exclamation, "Advertencia")
                                 End If
                             End If

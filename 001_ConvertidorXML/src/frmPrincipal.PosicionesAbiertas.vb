@@ -252,7 +252,7 @@ Partial Friend Class frmPrincipal
                         ' raises an error. That error sends control to the handler, which adds the
                         ' node. Key example: package 12 and custodian "045" give
                         ' "idPaquete_12_045".
-                        On Error GoTo errConstruirSintaxisQuery
+                        On Error GoTo InsertaNodo
                         If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                             MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                             Exit Sub
@@ -277,7 +277,7 @@ Partial Friend Class frmPrincipal
         ' Normal exit. Reaching the handler is the only path that adds nodes.
         Exit Sub
 
-errConstruirSintaxisQuery:
+InsertaNodo:
 
         ' Builds a participant node under the root with three info children: package, operation
         ' count and source path.
@@ -465,7 +465,7 @@ errConstruirSintaxisQuery:
                 If ControlAdminXML.RolEntregaPaquete(idCodRolParticipante, idCodPaquete) Then
                     ' As in iIncluirArchivoPA, a missing key makes this line raise the error that
                     ' leads to the handler adding the node.
-                    On Error GoTo errConstruirSintaxisQuery
+                    On Error GoTo InsertaNodo
                     If ArbolPA.Nodes.Find("idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, True)(0).Index >= 0 Then
                         MsgBox("Ya existe un nodo para el Participante/Producto seleccionado.", MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton1, "Atención")
                         Exit Sub
@@ -485,7 +485,7 @@ errConstruirSintaxisQuery:
         End If
         Exit Sub
 
-errConstruirSintaxisQuery:
+InsertaNodo:
 
         ArbolPA.Nodes.Find(key:="idPadre", searchAllChildren:=True)(0).Nodes.Add(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, text:=ReguladoPACmbo.Text, imageIndex:=icoFolderFull, selectedImageIndex:=icoFolderOpen)
         ArbolPA.Nodes.Find(key:="idPaquete_" & CStr(idCodPaquete) & "_" & CodAgenteCustodio, searchAllChildren:=True)(0).Nodes.Add(key:="idInfo" & CStr(numHijosPA) & "Paq", text:="Paquete de información código " & PaquetePACmbo.Text, imageIndex:=icoFile, selectedImageIndex:=icoFileWritten)
