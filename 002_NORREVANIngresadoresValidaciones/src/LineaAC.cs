@@ -102,5 +102,5 @@ namespace NORREVAN.Ingresadores.ValidacionesAC
         }
 
         #endregion
-}
+    }
 }

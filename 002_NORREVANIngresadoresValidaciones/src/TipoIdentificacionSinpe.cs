@@ -10,8 +10,8 @@ namespace NORREVAN.Ingresadores.ValidacionesAC
         }
 
         /// <summary>
-        /// Trimmed when checking the type but not when looking up the pattern, so stored padding
-        /// disables the format check.
+        /// Trimmed both when checking the type and when looking up its pattern, so stored padding
+        /// does not matter.
         /// </summary>
         public string CoTipoIdentificacion { get; set; }
 
