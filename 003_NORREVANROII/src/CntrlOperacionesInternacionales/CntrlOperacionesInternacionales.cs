@@ -2,7 +2,6 @@ using NORREVAN.ROII.CapaDatos.Modelos;
 using System.Linq;
 using System.Collections.Generic;
 using System;
-using LineaOperacion = NORREVAN.ROII.CapaDatos.Modelos.OperacionInternacional;
 using System.Xml;
 using System.Text.RegularExpressions;
 
@@ -169,7 +168,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             }
         }
 
-        private void validarCodigosMoneda(LineaOperacion op, int numLinea)
+        private void validarCodigosMoneda(OperacionInternacional op, int numLinea)
         {
             // An empty currency is not reported here. MonedasISO must be assigned before
             // validation, or a non-empty currency throws.
@@ -179,7 +178,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             }
         }
 
-        private void validarCodigoEntidad(LineaOperacion op, int numLinea)
+        private void validarCodigoEntidad(OperacionInternacional op, int numLinea)
         {            
             if (String.IsNullOrEmpty(this.coEntidad))
             {
@@ -187,7 +186,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             }
         }
 
-        private void validarFechaNegociacion(LineaOperacion op, int numLinea)
+        private void validarFechaNegociacion(OperacionInternacional op, int numLinea)
         {
             // The date is boxed, so 'is DateTime' skips cells that could not be read as dates.
             // Equals compares exact values, so a stored time of day other than midnight fails the
@@ -198,7 +197,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
             }
         }
 
-        private void validarFechaLiquidacion(LineaOperacion op, int numLinea)
+        private void validarFechaLiquidacion(OperacionInternacional op, int numLinea)
         {
             // The settlement date may equal or follow the cut-off date, but never precede it.
             if (op.fechaLiquidacion is DateTime && (DateTime)op.fechaLiquidacion < this.fechaCorte )
@@ -372,7 +371,7 @@ namespace NORREVAN.ROII.CntrlOperacionesInternacionales
         /// The casts assume validation left every date as a DateTime and every amount as a decimal.
         /// A line whose date or amount could not be converted throws here.
         /// </summary>
-        private XmlNode generarLineaXML(XmlDocument xmlDoc, LineaOperacion operacion)
+        private XmlNode generarLineaXML(XmlDocument xmlDoc, OperacionInternacional operacion)
         {
             XmlNode lineaOperacion = xmlDoc.CreateNode(XmlNodeType.Element, "LINEA_OPERACION", "");
             lineaOperacion.AppendChild(crearElementoConInnerText("CO_OPERACION", operacion.codigoOperacion, xmlDoc));

@@ -49,21 +49,21 @@ namespace NORREVAN.ROII.CapaDatos.Modelos
 
         [Display(Name = "Valor facial")]
         [Required(ErrorMessage = "El campo '{0}' es requerido")]
-        [PresionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 4, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
+        [PrecisionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 4, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
         [MayorCero(ErrorMessage = "El campo '{0}' debe ser mayor que cero")]
         public string valorFacial { get; set; }
 
         [Display(Name = "Valor transado")]
         [Required(ErrorMessage = "El campo '{0}' es requerido")]
         [MayorCero(ErrorMessage = "El campo '{0}' debe ser mayor que cero")]
-        [PresionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 2, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
+        [PrecisionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 2, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
         [Decimal(ErrorMessage = "El campo '{0}' no tiene un formato numérico válido")]
         public Object valorTransado { get; set; }
 
         [Display(Name = "Precio de negociación")]
         [Required(ErrorMessage = "El campo '{0}' es requerido")]
         [MayorCero(ErrorMessage = "El campo '{0}' debe ser mayor que cero")]
-        [PresionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 6, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
+        [PrecisionEscalaDeNumero(cantidadDigitosEnteros = 18, cantidadDecimales = 6, ErrorMessage = "El campo '{0}' puede tener en su parte entera hasta {1} dígitos y la parte decimal hasta {2} dígitos")]
         [Decimal(ErrorMessage = "El campo '{0}' no tiene un formato numérico válido")]
         public Object precio { get; set; }
 
@@ -136,7 +136,7 @@ namespace NORREVAN.ROII.CapaDatos.Modelos
         public override int GetHashCode()
         {
             int H1 = ((this.fechaNegociacion == null) ? 0 : this.fechaNegociacion.GetHashCode());
-            int H2 = ((this.fechaLiquidacion == null) ? 0 : this.fechaLiquidacion.GetHashCode()); ;
+            int H2 = ((this.fechaLiquidacion == null) ? 0 : this.fechaLiquidacion.GetHashCode());
             int H3 = ((this.precio == null) ? 0 : this.precio.GetHashCode());
 
             return this.codigoOperacion.GetHashCode() ^

@@ -5,11 +5,11 @@ using System.Data.SqlTypes;
 
 namespace NORREVAN.ROII.CapaDatos.DataAnnotations
 {
-    public class PresionEscalaDeNumeroAttribute : ValidationAttribute
+    public class PrecisionEscalaDeNumeroAttribute : ValidationAttribute
     {
         public int cantidadDecimales { get; set; }
         public int cantidadDigitosEnteros { get; set; }
-        public PresionEscalaDeNumeroAttribute()
+        public PrecisionEscalaDeNumeroAttribute()
         {
             this.cantidadDecimales = 0;
             this.cantidadDigitosEnteros = 18;
@@ -25,15 +25,15 @@ namespace NORREVAN.ROII.CapaDatos.DataAnnotations
 
             if (value == null)
                 return true;
-            decimal dev;
-            bool esDecimal = decimal.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Number, CultureInfo.InvariantCulture, out dev);
+            decimal numero;
+            bool esDecimal = decimal.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Number, CultureInfo.InvariantCulture, out numero);
             if (!esDecimal)
                 return true;
 
             // SqlDecimal keeps the parsed scale, so trailing zeros count: "1.500" has scale 3 and
             // integer digits 1, and fails when cantidadDecimales is 2.
-            int pDecimal = ((SqlDecimal)dev).Scale;
-            int pEntera = ((SqlDecimal)dev).Precision - pDecimal;
+            int pDecimal = ((SqlDecimal)numero).Scale;
+            int pEntera = ((SqlDecimal)numero).Precision - pDecimal;
             bool validaDecimales = (cantidadDecimales >= pDecimal);
             bool validaEnteros = (cantidadDigitosEnteros >= pEntera);
             return validaDecimales && validaEnteros;
